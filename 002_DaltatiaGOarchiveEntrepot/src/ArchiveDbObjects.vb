@@ -371,6 +371,17 @@ Partial Public Class UpdateSchema
         SchemaVersion = 11
     End Sub
 
+    ''' <summary>
+    ''' Nothing in the store changed at this step; only the version is recorded.
+    ''' </summary>
+    Private Sub UpdateSchema13()
+        If Not IsSchemaUpdated("13") Then
+            UpdateSchemaInfo("13")
+        End If
+
+        SchemaVersion = 13
+    End Sub
+
     Private Sub UpdateSchema22()
         'Construire une requete pour verifier si 
         'la version a deja ete inserer dans la table 
@@ -415,7 +426,7 @@ Partial Public Class UpdateSchema
             ' The role is stored once first, then again after its territory and package access
             ' lists are filled.
             role.Store(Manager.Connection)
-            Dim territoires As RoleTerritoires = role.Territoires(Manager.Connection)
+            Dim territoires As RoleTerritoires = role.RoleTerritoires(Manager.Connection)
 
             ' Every catalogue territory and every package is granted ReadWrite, so users keep
             ' the full access they had before roles existed.
@@ -813,6 +824,23 @@ Public Enum GOnetMAJEnum As Integer
     MAJEnCours = 50
     MAJComplete = 60
     MAJErreur = 70
+    ' Names the publish choice and the archive grids use for the same stored states.
+    Aucun = AucuneMAJ
+    Tous = AMettreAJour
+    Actions = AAutoriserParAdmin
+    Non = AucuneMAJ
+    Oui = 1
+    GOnetAttente = AMettreAJour
+    Annulee = MAJAnnulee
+    GOnetAnnule = MAJAnnulee
+    Envoyee = EnvoyerPourMAJ
+    GOnetExpedie = EnvoyerPourMAJ
+    EnCoursGeneration = MAJEnCours
+    GOnetEnCours = MAJEnCours
+    Terminee = MAJComplete
+    GOnetComplete = MAJComplete
+    Erreur = MAJErreur
+    ErreurDonnees = MAJErreur
 End Enum
 
 ''' <summary>

@@ -137,9 +137,7 @@ End Class
 '''<summary>
 ''' La liste d'archives
 '''</summary>
-<System.Runtime.InteropServices.GuidAttribute("c70238a0-3fc9-4fef-93e6-0a8829e73a65"),
- System.Runtime.InteropServices.ClassInterfaceAttribute(System.Runtime.InteropServices.ClassInterfaceType.None),
- Microsoft.VisualBasic.ComClass("c70238a0-3fc9-4fef-93e6-0a8829e73a65",
+<Microsoft.VisualBasic.ComClass("c70238a0-3fc9-4fef-93e6-0a8829e73a65",
                                 "b44ab3f6-c364-46ba-93ef-cb2b7c5463fb",
                                 "13315f7d-1590-4caf-84b6-dbd57ef0300c")>
 Public Class Archives

@@ -1,9 +1,7 @@
 '''<summary>
 ''' La config
 '''</summary>
-<System.Runtime.InteropServices.GuidAttribute("5fbc5cc2-dd8a-4a54-953c-5962c568788a"),
- System.Runtime.InteropServices.ClassInterfaceAttribute(System.Runtime.InteropServices.ClassInterfaceType.None),
- Microsoft.VisualBasic.ComClass("5fbc5cc2-dd8a-4a54-953c-5962c568788a",
+<Microsoft.VisualBasic.ComClass("5fbc5cc2-dd8a-4a54-953c-5962c568788a",
                                 "6b3da9dd-23bb-4546-a3de-2cb41d689d1a",
                                 "b2c827c5-260a-49c3-a13a-928b8c72ff1c")>
 Public Class Config

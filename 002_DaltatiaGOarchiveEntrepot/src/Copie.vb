@@ -1,7 +1,6 @@
 Imports System.Data.Common
 
 <Microsoft.VisualBasic.ComClass("8f52eef2-3f8f-4457-a3d6-b6110583feff", "7c42f96b-ef7b-4209-8e58-e86f33e8752f", "a86a48e9-f3fd-4989-9f94-342a2cf00ae7")> _
-<System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.None)> _
 Public Class Copie
     Implements IArchiveDbObject
 

@@ -1,5 +1,4 @@
 <Microsoft.VisualBasic.ComClass("5552048b-f9c1-4e94-abeb-6599b3c4d0e2", "683e74e2-95ca-4ff7-9a44-a1ecfe03865c", "0ab0bece-c78e-4016-8268-fcab8fbec847")> _
-<System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.None)> _
 Public Class Copies
     Inherits List(Of Copie)
 

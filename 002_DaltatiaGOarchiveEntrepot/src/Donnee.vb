@@ -233,6 +233,10 @@ Public Class FiltreString
     Public Shared Narrowing Operator CType(v As String) As FiltreString
         Return New FiltreString(v)
     End Operator
+
+    Public Shared Operator Like(s As String, f As FiltreString) As Boolean
+        Return s Like f._value
+    End Operator
 End Class
 
 

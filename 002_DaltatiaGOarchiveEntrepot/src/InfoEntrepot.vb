@@ -192,6 +192,7 @@ Imports Daltatia.TerrUtil
         End Get
     End Property
 
+    Public ReadOnly Territoire As TerritoireEntrepot
     Public ReadOnly Paquet As Paquet
     Public ReadOnly Poste As String
 End Class

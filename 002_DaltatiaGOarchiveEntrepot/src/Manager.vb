@@ -703,7 +703,7 @@ Public Class Manager
                 If user Is Nothing Then
                     user = New Utilisateur
                     user.IdUtilisateur = CInt(ModDb.GetValue(rst, "Expr1"))
-                    user.Nom = "Inconnu-" & CStr(user.IdUtilisateur)
+                    user.Utilisateur = "Inconnu-" & CStr(user.IdUtilisateur)
                     user.NomUtilisateur = "Inconnu-" & CStr(user.IdUtilisateur)
                 End If
 
@@ -723,7 +723,7 @@ Public Class Manager
     ''' </summary>
     Public Function CheckLock(ByVal dataList As Donnees, terrEntPath As String, terrId As Integer) As Boolean
         Dim locked As Boolean = False
-        For Each data In dataList
+        For Each data As Donnee In dataList
             If data.Edition AndAlso System.IO.File.Exists(data.Fichier) Then
                 Dim relpath As String = data.Fichier.Replace(terrEntPath, "")
                 If CheckLock(relpath, terrId) Then
@@ -741,7 +741,7 @@ Public Class Manager
     ''' </summary>
     Public Function CheckApplicationLock(ByVal dataList As Donnees) As Boolean
         Dim locked As Boolean = False
-        For Each data In dataList
+        For Each data As Donnee In dataList
             If data.GdbHasLock Then
                 RaiseEvent DataIsApplicationLocked(data.Fichier)
                 locked = True
@@ -752,7 +752,7 @@ Public Class Manager
 
     Public Sub ReleaseLock(cp As Copie)
         Dim lst As Donnees = cp.Donnees(Me.Connection)
-        For Each data In lst
+        For Each data As Donnee In lst
             ' Copy data paths are combined with the copy's local folder before being tested on
             ' disk.
             data.Fichier = PathCombine(cp.DossierLocal, data.Fichier)
@@ -795,7 +795,7 @@ Public Class Manager
 
         Dim lst As New List(Of ArchiveDonnee)
 
-        For Each data In donnees
+        For Each data As Donnee In donnees
             Dim comm = conn.CreateCommand()
             ' One query per package file pattern, so a file matched by two patterns can appear
             ' twice in the result.

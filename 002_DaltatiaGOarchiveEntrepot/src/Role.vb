@@ -27,6 +27,15 @@ Public Class Role
         None = 0
         [ReadOnly] = 1
         [ReadWrite] = 2
+        ' Names the forms use for the same stored levels.
+        Aucun = None
+        Exclu = None
+        Consult = [ReadOnly]
+        Lecture = [ReadOnly]
+        LectureSeule = [ReadOnly]
+        Edition = [ReadWrite]
+        LectureEcriture = [ReadWrite]
+        Administration = [ReadWrite]
     End Enum
 
     Private Sub InitFromReader(reader As DbDataReader)

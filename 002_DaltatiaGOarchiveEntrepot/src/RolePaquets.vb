@@ -4,7 +4,6 @@ Imports System.Data.Common
 ''' RolePaquet is one row of AzRolePaquet: the access one role has to one package. An IdRolePaquet
 ''' of -1 means the row has not been stored yet.
 ''' </summary>
-<System.Runtime.InteropServices.Guid("38978f05-96c9-455b-87d1-bd2d8f8decac")>
 <ComClass(RolePaquet.ClassId, RolePaquet.InterfaceId, RolePaquet.EventsId)>
 Public Class RolePaquet
     Implements IArchiveDbObject
@@ -114,7 +113,6 @@ End Class
 ''' <summary>
 ''' RolePaquets holds the package access entries of a single role.
 ''' </summary>
-<System.Runtime.InteropServices.Guid("0bfbbccc-73ac-4be9-aee4-f96bd73cad76")>
 <ComClass(RolePaquets.ClassId, RolePaquets.InterfaceId, RolePaquets.EventsId)>
 Public Class RolePaquets
     Inherits List(Of RolePaquet)

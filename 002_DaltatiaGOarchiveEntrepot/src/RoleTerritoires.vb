@@ -110,7 +110,6 @@ End Class
 ''' <summary>
 ''' RoleTerritoires holds the territory access entries of a single role.
 ''' </summary>
-<System.Runtime.InteropServices.Guid("e09adc3c-ec5c-4c5a-8457-78c7c8b783b0")>
 <ComClass(RoleTerritoires.ClassId, RoleTerritoires.InterfaceId, RoleTerritoires.EventsId)>
 Public Class RoleTerritoires
     Inherits List(Of RoleTerritoire)

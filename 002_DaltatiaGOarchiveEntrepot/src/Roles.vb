@@ -3,7 +3,6 @@ Imports System.Data.Common
 ''' <summary>
 ''' Roles is the list of all roles, read from the database.
 ''' </summary>
-<System.Runtime.InteropServices.Guid("61904981-69f2-4902-ada8-83ee1184ca4d")>
 <ComClass(Roles.ClassId, Roles.InterfaceId, Roles.EventsId)>
 Public Class Roles
     Inherits List(Of Role)

@@ -35,6 +35,62 @@ Partial Public Class TerritoireEntrepot
         Fuseau = fuseauTerr
     End Sub
 
+    Private _codeMuni As String
+    Private _nomTerritoire As String
+    Private _aliasTerritoire As String
+    Private _rootPath As String
+    Private _fuseau As String
+
+    Public Property IdTerritoire As Integer
+    ''' <summary>
+    ''' The territory's folder below its root path, e.g. "\MariaChapdelaine\92012Normandin".
+    ''' </summary>
+    Public Property DossierTerritoire As String
+    Public Property DateCreation As Date?
+
+    ''' <summary>
+    ''' Registers a local territory in the store: same code, names and zone, and the folder it has
+    ''' below its root path.
+    ''' </summary>
+    Public Sub New(ByVal t As Territoire)
+        Me.New(t.CodeMuni, t.NomTerritoire, t.AliasTerritoire, t.TerritoirePath.Substring(t.RootPath.Length), t.Fuseau)
+        DateCreation = Now
+    End Sub
+
+    ''' <summary>
+    ''' The territory's folder under RootPath, which the manager sets to the store folder.
+    ''' </summary>
+    Public Overrides Property TerritoirePath() As String
+        Get
+            Return PathCombine(If(_rootPath, ""), DossierTerritoire)
+        End Get
+        Set(ByVal value As String)
+        End Set
+    End Property
+
+    Public Sub Store(ByVal conn As DbConnection) Implements IArchiveDbObject.Store
+        Dim cmd As DbCommand = conn.CreateCommand
+        Dim fields As String() = {"CodeMuni", "NomTerritoire", "AliasTerritoire", "DossierTerritoire", "Fuseau", "DateCreation"}
+        cmd.Parameters.Add(ModDb.CreateParameter("@CodeMuni", OleDbType.VarWChar, CodeMuni))
+        cmd.Parameters.Add(ModDb.CreateParameter("@NomTerritoire", OleDbType.VarWChar, NomTerritoire))
+        cmd.Parameters.Add(ModDb.CreateParameter("@AliasTerritoire", OleDbType.VarWChar, AliasTerritoire))
+        cmd.Parameters.Add(ModDb.CreateParameter("@DossierTerritoire", OleDbType.LongVarWChar, DossierTerritoire))
+        cmd.Parameters.Add(ModDb.CreateParameter("@Fuseau", OleDbType.VarWChar, Fuseau))
+        cmd.Parameters.Add(ModDb.CreateParameter("@DateCreation", OleDbType.Date, ModDb.GetNullableValue(DateCreation)))
+        If IdTerritoire = -1 Then
+            cmd.CommandText = "INSERT INTO AzTerritoire (" & String.Join(",", fields) & ") VALUES (?, ?, ?, ?, ?, ?)"
+        Else
+            cmd.CommandText = "UPDATE AzTerritoire SET " & String.Join(",", fields.Select(Function(f) ModDb.AddSetParameter(f))) & _
+                " WHERE " & ModDb.AddSetParameter("IdTerritoire")
+            cmd.Parameters.Add(ModDb.CreateParameter("@IdTerritoire", OleDbType.Integer, IdTerritoire))
+        End If
+        cmd.ExecuteNonQuery()
+        If IdTerritoire = -1 Then
+            cmd.CommandText = "SELECT @@IDENTITY;"
+            IdTerritoire = CInt(cmd.ExecuteScalar())
+        End If
+    End Sub
+
     Public Sub Delete(ByVal conn As DbConnection)
         Dim cmd As DbCommand = conn.CreateCommand
 
@@ -105,6 +161,8 @@ End Class
 <ComClass("d477d15b-dbb3-4536-9db8-20c42ae59715", "b9d3968e-8505-4e38-9b80-779afd7f0a4b", "5599543e-06a3-4a85-83c3-6d46ecf244bb")> _
 Partial Public Class TerritoireLocal
     Inherits Territoire
+
+    Private _terr As Daltatia.Territoires.Territoire
 
     ''' <summary>
     ''' COM creation needs a public parameterless constructor.

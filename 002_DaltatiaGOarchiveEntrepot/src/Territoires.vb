@@ -22,7 +22,6 @@ End Class
 ''' <summary>
 ''' Territoires is a list of territories that COM clients can use.
 ''' </summary>
-<System.Runtime.InteropServices.Guid("01d96c39-6f3e-4d4e-8641-1f9cea6bb254")>
 <ComClass(Territoires.ClassId, Territoires.InterfaceId, Territoires.EventsId)>
 Public Class Territoires
     Inherits List(Of Territoire)

@@ -3,8 +3,6 @@ Imports System.Runtime.InteropServices
 ''' <summary>
 ''' TypeOperation is one operation type with its name and description.
 ''' </summary>
-<Guid("e87c9330-335e-4060-84a5-cf594df48136")> _
-<ClassInterface(ClassInterfaceType.None)> _
 <ComClass(TypeOperation.ClassId, TypeOperation.InterfaceId, TypeOperation.EventsId)> _
 Public Class TypeOperation
     Implements IArchiveDbObject
@@ -41,8 +39,6 @@ End Class
 ''' <summary>
 ''' TypeOperations is a list of operation types that COM clients can use.
 ''' </summary>
-<Guid("4620497a-95b5-4a78-aeba-034a7c22c57e")> _
-<ClassInterface(ClassInterfaceType.None)> _
 <ComClass(TypeOperations.ClassId, TypeOperations.InterfaceId, TypeOperations.EventsId)> _
 Public Class TypeOperations
     Inherits List(Of TypeOperation)
