@@ -13,7 +13,7 @@ if [ -z "${DISPLAY:-}" ]; then
 fi
 runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 out=$(mktemp)
-mono "$runner" tests/bin/Debug/net48/Tests.dll "$@" | tee "$out"
+mono "$runner" tests/bin/Debug/net48/Tests.dll -noshadow "$@" | tee "$out"
 summary=$(grep -E 'Total: [0-9]+' "$out" | tail -1)
 rm -f "$out"
 [ -n "$summary" ] || { echo "0 passed, 1 failed"; exit 1; }

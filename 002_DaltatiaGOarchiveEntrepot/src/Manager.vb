@@ -570,9 +570,188 @@ Public Class Manager
 
     End Sub
 
+    ''' <summary>
+    ''' Copies the package's data of this territory from the store into the local territory, read-only
+    ''' unless edition or ForcerRW. With edition, data another user holds in edition is refused, and
+    ''' the edition is taken for this user and workstation. False when refused, cancelled or failed,
+    ''' with the local files as they were.
+    ''' </summary>
+    Public Function CopyLocal(ByVal terr As TerritoireEntrepot, ByVal paq As Paquet, ByVal edition As Boolean) As Boolean
+        RaiseEvent CopyStarted(String.Format("Récupération des données {0} du territoire {1}...", paq.NomPaquet, terr.NomTerritoire))
+        Dim terrLoc As TerritoireLocal = TerritoireLocalParCode(terr.CodeMuni)
+        If terrLoc Is Nothing Then Return Refuse("Le territoire n'existe pas sur ce poste : " & terr.CodeMuni)
+        If Not StartOperation(terr, paq, TypeOperations.FindTypeOperation("CopieLocale")) Then Return Refuse("Récupération annulée.")
+        Try
+            Dim entPath As String = StorePath(terr)
+            Dim locPath As String = IO.Path.GetFullPath(terrLoc.TerritoirePath)
+            Dim filtres As Donnees = paq.Donnees(Connection) ' FileList reads the loaded filters
+            Dim list As Donnees = paq.FileList(entPath)
+            If Not edition Then list.SetEdition(False)
+            For Each data As Donnee In list.Filter(True)
+                If CheckLock(Relative(data, entPath).Fichier, terr.IdTerritoire) Then Return Refuse("Récupération refusée : des données sont en édition par un autre utilisateur.")
+            Next
+            If CheckApplicationLock(list.ChangePath(entPath, locPath).Existing()) Then Return Refuse("Récupération refusée : des données locales sont utilisées par une application.")
+            OverwriteEdition(terr, paq, list, Copies(Poste, terr))
+            If Not CopyData(list, entPath, locPath) Then Return Refuse("Récupération annulée, les données locales sont inchangées.")
+
+            Dim cp As New Copie(Connection, terr, paq, Poste)
+            Dim derniere As Archive = GetInfoEntrepot(terr, paq, Poste).DerniereArchive
+            cp.IdUtilisateur = Utilisateur.IdUtilisateur
+            cp.DateCopie = Now
+            cp.Edition = edition
+            cp.DossierLocal = locPath
+            cp.IdArchive = If(derniere Is Nothing, -1, derniere.IdArchive)
+            cp.Note = ""
+            cp.Donnees(Connection) = RelativeList(list, entPath)
+            cp.Store(Connection)
+            RaiseEvent CopyDone("Récupération terminée.")
+            Return True
+        Finally
+            EndOperation()
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Sends this user's edited local data of the package to the store and archives it in a zip with
+    ''' its ArchiveInfo (only what changed for an Incremental package). delCopieLoc releases the
+    ''' edition, reallyDelCopieLoc also removes the local files of the copy.
+    ''' </summary>
+    Public Sub Publish(ByVal terr As TerritoireEntrepot, ByVal paq As Paquet, ByVal note As String, ByVal delCopieLoc As Boolean, _
+                       ByVal gonet As GOnetMAJEnum, ByVal reallyDelCopieLoc As Boolean)
+        RaiseEvent CopyStarted(String.Format("Publication des données {0} du territoire {1}...", paq.NomPaquet, terr.NomTerritoire))
+        Dim cp As New Copie(Connection, terr, paq, Poste)
+        If Not (cp.Edition AndAlso cp.IdUtilisateur = Utilisateur.IdUtilisateur) Then
+            Refuse("Aucune copie en édition de ces données sur ce poste.")
+            Exit Sub
+        End If
+        If Not StartOperation(terr, paq, TypeOperations.FindTypeOperation("Publication")) Then
+            Refuse("Publication annulée.")
+            Exit Sub
+        End If
+        Dim archFile As String = ""
+        Try
+            Dim entPath As String = StorePath(terr)
+            Dim locPath As String = IO.Path.GetFullPath(cp.DossierLocal)
+            Dim filtres As Donnees = paq.Donnees(Connection) ' FileList reads the loaded filters
+            Dim list As Donnees = paq.FileList(locPath).Filter(True)
+            If CheckApplicationLock(list) Then
+                Refuse("Publication refusée : des données sont utilisées par une application.")
+                Exit Sub
+            End If
+            If paq.Incremental Then list.Remove(list.UnchangedData(locPath, entPath))
+            Dim cancel As Boolean = False
+            If list.Count = 0 Then RaiseEvent CopyPrompt("Aucune donnée n'a changé depuis la dernière publication. Publier quand même?", cancel)
+            If cancel Then
+                Refuse("Publication annulée.")
+                Exit Sub
+            End If
+
+            Dim arch As New Archive With {.IdTerritoire = terr.IdTerritoire, .IdUtilisateur = Utilisateur.IdUtilisateur, _
+                .NomPaquet = paq.NomPaquet, .Poste = Poste, .DossierOrigine = cp.DossierLocal, .Note = note, _
+                .Incremental = paq.Incremental, .DateArchive = Now, .DateCheckout = cp.DateCopie, .GOnetMAJ = gonet}
+            arch.FichierArchive = "Archives" & terr.DossierTerritoire & "\" & paq.NomPaquet & "_" & arch.DateArchive.Value.ToString("yyyyMMdd_HHmmssfff") & ".zip"
+            arch.Donnees = RelativeList(list, locPath)
+            archFile = arch.FichierArchiveFull(Me)
+            RaiseEvent CopyProgress("Création de l'archive " & arch.FichierArchive, cancel)
+            list.SaveArchive(New ArchiveInfo(arch, terr), archFile, locPath)
+            If cancel OrElse Not CopyData(list, locPath, entPath, delCopieLoc, True) Then
+                IO.File.Delete(archFile)
+                Refuse("Publication annulée, l'entrepôt est inchangé.")
+                Exit Sub
+            End If
+            arch.Store(Connection)
+
+            cp.DateCopie = arch.DateArchive
+            cp.IdArchive = arch.IdArchive
+            cp.Store(Connection)
+            If delCopieLoc Then ReleaseLock(cp)
+            If reallyDelCopieLoc Then
+                For Each data As Donnee In cp.Donnees(Connection)
+                    Dim unit As New DataUtility(PathCombine(cp.DossierLocal, data.Fichier), "", False, data.IsFileGeodatabase)
+                    unit.Delete()
+                    unit.CleanUp()
+                Next
+                cp.Delete(Connection)
+            End If
+            RaiseEvent CopyDone("Publication terminée.")
+        Catch ex As Exception
+            If archFile <> "" AndAlso IO.File.Exists(archFile) Then IO.File.Delete(archFile)
+            Refuse("Publication : " & ex.Message)
+        Finally
+            EndOperation()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Brings back into the local territory the package's data as it stood at arch: the most recent
+    ''' archived version of each file up to it. With edition, the local copy stays in edition.
+    ''' </summary>
+    Public Function RestoreArchive(ByVal terr As TerritoireEntrepot, ByVal paq As Paquet, ByVal arch As Archive, ByVal edition As Boolean) As Boolean
+        RaiseEvent CopyStarted(String.Format("Restauration des données {0} de l'archive du {1}...", paq.NomPaquet, arch.DateArchive))
+        Dim terrLoc As TerritoireLocal = TerritoireLocalParCode(terr.CodeMuni)
+        If terrLoc Is Nothing Then Return Refuse("Le territoire n'existe pas sur ce poste : " & terr.CodeMuni)
+        If Not StartOperation(terr, paq, TypeOperations.FindTypeOperation("Restauration")) Then Return Refuse("Restauration annulée.")
+        Dim tempDir As String = IO.Path.Combine(IO.Path.GetTempPath, "GOarchive" & Guid.NewGuid.ToString("N"))
+        Try
+            Dim locPath As String = IO.Path.GetFullPath(terrLoc.TerritoirePath)
+            Dim errMsg As String = ""
+            If Not ExtractArchiveToTemp(MostRecentArchiveData(terr.IdTerritoire, paq, arch.IdArchive), tempDir, errMsg) Then Return False
+            Dim filtres As Donnees = paq.Donnees(Connection) ' FileList reads the loaded filters
+            Dim list As Donnees = paq.FileList(tempDir)
+            If Not edition Then list.SetEdition(False)
+            If Not CopyData(list, tempDir, locPath, overwrite:=True) Then Return Refuse("Restauration annulée, les données locales sont inchangées.")
+
+            Dim cp As New Copie(Connection, terr, paq, Poste)
+            cp.IdUtilisateur = Utilisateur.IdUtilisateur
+            If Not edition Then cp.DateCopie = arch.DateArchive
+            cp.Edition = edition
+            cp.DossierLocal = locPath
+            cp.IdArchive = arch.IdArchive
+            cp.Donnees(Connection) = RelativeList(list, tempDir)
+            cp.Store(Connection)
+            RaiseEvent CopyDone("Restauration terminée.")
+            Return True
+        Finally
+            EndOperation()
+            If IO.Directory.Exists(tempDir) Then IO.Directory.Delete(tempDir, True)
+        End Try
+    End Function
 #End Region
 
 #Region "Déclarations Privées"
+    ''' <summary>
+    ''' Ends a transfer that did not happen: CopyError brings the progress window to its end state.
+    ''' </summary>
+    Private Function Refuse(ByVal msg As String) As Boolean
+        RaiseEvent CopyError(msg)
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' The territory's folder in the store, as a full path.
+    ''' </summary>
+    Private Function StorePath(ByVal terr As TerritoireEntrepot) As String
+        terr.RootPath = EntrepotPath
+        Return IO.Path.GetFullPath(terr.TerritoirePath)
+    End Function
+
+    ''' <summary>
+    ''' The path below root in the store's form, "\Donnees\GOcadastre\a.mdb", which the copy and
+    ''' archive rows hold.
+    ''' </summary>
+    Private Function Relative(ByVal data As Donnee, ByVal root As String) As Donnee
+        Dim rel As Donnee = data.ChangePathDonnee(root, "")
+        rel.Fichier = rel.Fichier.Replace(IO.Path.DirectorySeparatorChar, "\"c)
+        Return rel
+    End Function
+
+    Private Function RelativeList(ByVal list As Donnees, ByVal root As String) As Donnees
+        Dim res As New Donnees
+        For Each data As Donnee In list
+            res.Add(Relative(data, root))
+        Next
+        Return res
+    End Function
     ''' <summary>
     ''' For every other package copied here in edition, data that also belongs to that package takes
     ''' its Edition and ForcerRW flags. Reading the files can then make them copy again.

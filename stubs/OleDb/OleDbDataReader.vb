@@ -19,13 +19,15 @@ Namespace Global.System.Data.OleDb
 
         ''' <summary>
         ''' A column declared as a date already comes back as Date; this also covers a date that
-        ''' a query computes, such as MAX(DateArchive).
+        ''' a query computes, such as MAX(DateArchive). Whole numbers come back as Integer, as Jet's do.
         ''' </summary>
         Public Overrides Function GetValue(ordinal As Integer) As Object
             Dim value = _reader.GetValue(ordinal)
             If TypeOf value Is String AndAlso Regex.IsMatch(CStr(value), "^\d{4}-\d\d-\d\d \d\d:\d\d:\d\d\.\d{3}$") Then
                 Return Date.ParseExact(CStr(value), OleDbCommand.DateFormat, CultureInfo.InvariantCulture)
             End If
+            ' Jet's whole numbers are 32 bits, SQLite's 64.
+            If TypeOf value Is Long AndAlso CLng(value) >= Integer.MinValue AndAlso CLng(value) <= Integer.MaxValue Then Return CInt(value)
             Return value
         End Function
 
