@@ -106,14 +106,21 @@ Public Class frmGOarchiveProgress
             Me.AddMessage(sMessage, MessageType.Warning)
         End If
 
+        TraitementTermine()
+        Me.AddMessage(msg, MessageType.Normal)
+        System.Media.SystemSounds.Exclamation.Play()
+    End Sub
+
+    ''' <summary>
+    ''' The end state of a finished transfer; 004 also calls it after cancelling an edition.
+    ''' </summary>
+    Public Sub TraitementTermine()
         Me.Text = "GOentrepôt - Traitement terminé"
         ' With _inProgress cleared, the renamed button closes the window.
         Me.butAnnuler.Text = "Fermer"
         _inProgress = False
         _waiting = False
         _waitingLastPoste = ""
-        Me.AddMessage(msg, MessageType.Normal)
-        System.Media.SystemSounds.Exclamation.Play()
 
     End Sub
 

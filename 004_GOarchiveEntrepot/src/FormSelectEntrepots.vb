@@ -6,6 +6,15 @@ Imports System.ComponentModel
 Imports GOarchiveEntrepot.My
 
 Public Class FormSelectEntrepots
+
+    ''' <summary>
+    ''' The program's manager, which My.ModGOarchiveEntrepotApp holds.
+    ''' </summary>
+    Private ReadOnly Property Manager As Manager
+        Get
+            Return My.ModGOarchiveEntrepotApp.Manager
+        End Get
+    End Property
     Private _binding As BindingSource
     Private _currentEntrepotDefition As EntrepotDefinition = Nothing
     Public ReadOnly Property SelectedEntrepotDefinition As EntrepotDefinition

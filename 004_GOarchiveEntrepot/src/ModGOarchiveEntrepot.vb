@@ -7,7 +7,7 @@ Module ModGOarchiveEntrepot
 #Region "Types"
     ''' <summary>Configuration</summary>
     Class Config
-        Inherits Application.Config
+        Inherits GOarchive.Entrepot.Config
 
 #Region "Champs"
 

@@ -27,7 +27,7 @@ Partial Class frmGOarchiveEntrepot
         Me.TabControl1 = New System.Windows.Forms.TabControl()
         Me.TabPage1 = New System.Windows.Forms.TabPage()
         Me.butOuvrirTerrLocal = New System.Windows.Forms.Button()
-        Me.cboTerritoire = New Daltatia.GOarchive.Entrepot.CustomAutoCompleteComboBox()
+        Me.cboTerritoire = New GOarchiveEntrepot.CustomAutoCompleteComboBox()
         Me.clbPaquet = New System.Windows.Forms.ListBox()
         Me.ctxMenuPaquet = New System.Windows.Forms.ContextMenuStrip(Me.components)
         Me.ctxMenuCreateStructureMenuItem = New System.Windows.Forms.ToolStripMenuItem()
@@ -59,7 +59,7 @@ Partial Class frmGOarchiveEntrepot
         Me.DateArchive = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.Edition = New System.Windows.Forms.DataGridViewCheckBoxColumn()
         Me.Note = New System.Windows.Forms.DataGridViewTextBoxColumn()
-        Me.cboCopieTerrFiltre = New Daltatia.GOarchive.Entrepot.CustomAutoCompleteComboBox()
+        Me.cboCopieTerrFiltre = New GOarchiveEntrepot.CustomAutoCompleteComboBox()
         Me.TabPage3 = New System.Windows.Forms.TabPage()
         Me.butAnnulerDiffusion = New System.Windows.Forms.Button()
         Me.cboArchiveGOnetFiltre = New System.Windows.Forms.ComboBox()
@@ -74,7 +74,7 @@ Partial Class frmGOarchiveEntrepot
         Me.Label2 = New System.Windows.Forms.Label()
         Me.butSupprimer = New System.Windows.Forms.Button()
         Me.butAfficher = New System.Windows.Forms.Button()
-        Me.cboArchiveTerrFiltre = New Daltatia.GOarchive.Entrepot.CustomAutoCompleteComboBox()
+        Me.cboArchiveTerrFiltre = New GOarchiveEntrepot.CustomAutoCompleteComboBox()
         Me.butFermer = New System.Windows.Forms.Button()
         Me.FolderBrowserDialog1 = New System.Windows.Forms.FolderBrowserDialog()
         Me.lblStatus = New System.Windows.Forms.Label()
@@ -855,13 +855,13 @@ Partial Class frmGOarchiveEntrepot
     Friend WithEvents butGererEntrepot As System.Windows.Forms.Button
     Friend WithEvents butRestaurer As System.Windows.Forms.Button
     Friend WithEvents butDetails As System.Windows.Forms.Button
-    Friend WithEvents cboTerritoire As Daltatia.GOarchive.Entrepot.CustomAutoCompleteComboBox
-    Friend WithEvents cboArchiveTerrFiltre As Daltatia.GOarchive.Entrepot.CustomAutoCompleteComboBox
+    Friend WithEvents cboTerritoire As GOarchiveEntrepot.CustomAutoCompleteComboBox
+    Friend WithEvents cboArchiveTerrFiltre As GOarchiveEntrepot.CustomAutoCompleteComboBox
     Friend WithEvents cboArchiveUtilFiltre As System.Windows.Forms.ComboBox
     Friend WithEvents cboArchivePaqFiltre As System.Windows.Forms.ComboBox
     Friend WithEvents cboCopieUtilFiltre As System.Windows.Forms.ComboBox
     Friend WithEvents cboCopiePaqFiltre As System.Windows.Forms.ComboBox
-    Friend WithEvents cboCopieTerrFiltre As Daltatia.GOarchive.Entrepot.CustomAutoCompleteComboBox
+    Friend WithEvents cboCopieTerrFiltre As GOarchiveEntrepot.CustomAutoCompleteComboBox
     Friend WithEvents Label7 As System.Windows.Forms.Label
     Friend WithEvents butCopieAnnulerFiltre As System.Windows.Forms.Button
     Friend WithEvents butArchiveAnnulerFiltre As System.Windows.Forms.Button

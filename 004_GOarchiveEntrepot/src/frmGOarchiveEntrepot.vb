@@ -1,3 +1,4 @@
+Imports GOarchiveEntrepot.My.ModGOarchiveEntrepotApp
 Imports System.IO
 Imports Daltatia.GOarchive.Application
 Imports Daltatia.GOarchive.Entrepot
@@ -7,6 +8,15 @@ Imports Daltatia.Territoires
 ''' Main window: operations on one territory and package, the copy log and the archive list.
 ''' </summary>
 Public Class frmGOarchiveEntrepot
+
+    ''' <summary>
+    ''' The program's manager, which My.ModGOarchiveEntrepotApp holds.
+    ''' </summary>
+    Private ReadOnly Property Manager As Manager
+        Get
+            Return My.ModGOarchiveEntrepotApp.Manager
+        End Get
+    End Property
 
     Private Const cArchiveLogFile As String = "GOarchive.xml"
     ''' <summary>
@@ -1309,6 +1319,43 @@ Public Class frmGOarchiveEntrepot
         LoadArchives(False)
     End Sub
 
+    ''' <summary>
+    ''' An administrator plans the web diffusion of the selected archive: its GOnetMAJ becomes
+    ''' AMettreAJour. An archive already planned or already diffused is left as it is, and another
+    ''' archive of the same territory and package already planned needs a confirmation.
+    ''' </summary>
+    Private Sub butDiffuser_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+
+        If Me.dgvArchives.SelectedRows.Count = 0 Then Exit Sub
+
+        Dim archive As Archive = Me.dgvArchives.SelectedRows(0).DataBoundItem
+        If archive Is Nothing Then Exit Sub
+
+        If Not Manager.Utilisateur.Administrateur Then
+            MessageBox.Show(My.Resources.MsgAAutoriserParAdmin, My.Resources.LabelDiffusionWeb, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Exit Sub
+        End If
+
+        Select Case archive.GOnetMAJ
+            Case GOnetMAJEnum.AMettreAJour
+                MessageBox.Show(My.Resources.MsgDiffusionPrevue, My.Resources.LabelDiffusionWeb, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Exit Sub
+            Case GOnetMAJEnum.Oui, GOnetMAJEnum.Envoyee, GOnetMAJEnum.EnCoursGeneration, GOnetMAJEnum.Terminee
+                MessageBox.Show(My.Resources.MsgDejaDiffuse, My.Resources.LabelDiffusionWeb, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Exit Sub
+        End Select
+
+        Dim planifiees As Archives = Manager.Archives(Manager.TerritoireEntrepot(archive.IdTerritoire), Manager.PaquetParNom(archive.NomPaquet)).FilterMAJ
+        If planifiees.Any(Function(a) a.IdArchive <> archive.IdArchive) Then
+            If MessageBox.Show(My.Resources.QuesDiffuserAutreArchive, My.Resources.LabelDiffusionWeb, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.No Then Exit Sub
+        End If
+
+        archive.GOnetMAJ = GOnetMAJEnum.AMettreAJour
+        archive.Store(Manager.Connection)
+
+        LoadArchives(False)
+    End Sub
+
 
     ''' <summary>
     ''' Rebuilds the main combo in the new order with nothing selected. _fromHere keeps
@@ -1432,7 +1479,7 @@ Public Class frmGOarchiveEntrepot
 
         Dim paq As Paquet = Me.clbPaquet.SelectedItem
         If paq Is Nothing Then Exit Sub
-        Dim data As Donnees = paq.Donnees(Manager.Connection)
+        Dim data As Daltatia.GOarchive.Entrepot.Donnees = paq.Donnees(Manager.Connection)
 
         Try
             paq.CreateFolderStructure(terrLocal.TerritoirePath)

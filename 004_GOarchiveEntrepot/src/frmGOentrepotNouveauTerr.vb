@@ -159,7 +159,7 @@ Public Class frmGOentrepotNouveauTerr
             Path &= "\" & _terrEnt.CodeMuni & "_" & _terrEnt.NomTerritoire
         End If
 
-        txtPathPreview.Text = Territoires.SimplifyDirectoryName(Path)
+        txtPathPreview.Text = Daltatia.Territoires.Territoires.SimplifyDirectoryName(Path)
     End Sub
 
     Private Sub txtPathTerr_TextChanged(sender As Object, e As System.EventArgs) Handles txtPathTerr.TextChanged

@@ -1,9 +1,19 @@
+Imports GOarchiveEntrepot.My.ModGOarchiveEntrepotApp
 Imports Daltatia.GOarchive.Entrepot
 
 ''' <summary>
 ''' Read-only view of one archive; setting Archive rebuilds the whole text.
 ''' </summary>
 Public Class frmGoarchiveDetails
+
+    ''' <summary>
+    ''' The program's manager, which My.ModGOarchiveEntrepotApp holds.
+    ''' </summary>
+    Private ReadOnly Property Manager As Manager
+        Get
+            Return My.ModGOarchiveEntrepotApp.Manager
+        End Get
+    End Property
 
     Public Event SearchingStarted()
     Public Event SearchingDone()
