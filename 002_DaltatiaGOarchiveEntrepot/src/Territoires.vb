@@ -18,6 +18,14 @@ Public MustInherit Class Territoire
     Public Sub New()
     End Sub
 
+    ''' <summary>
+    ''' Lists and combos show the alias, or the name when there is no alias.
+    ''' </summary>
+    Public Overrides Function ToString() As String
+        If Not Me.AliasTerritoire = "" Then Return Me.AliasTerritoire
+        Return Me.NomTerritoire
+    End Function
+
 End Class
 ''' <summary>
 ''' Territoires is a list of territories that COM clients can use.
