@@ -145,9 +145,9 @@ Public Class frmGOarchiveEntrepot
         End If
 
         ' When the tab is entered, the territory filter follows the territory chosen on the first
-        ' tab. If this changes the selection, the filter's SelectedIndexChanged calls
+        ' tab, if any. If this changes the selection, the filter's SelectedIndexChanged calls
         ' LoadCopies(False) once more, because _fromHere is already false here.
-        If sync Then
+        If sync AndAlso Me.cboTerritoire.SelectedItem IsNot Nothing Then
             Dim selTerr As TerritoireEntrepot = Me.cboTerritoire.SelectedItem
             For Each terr As TerritoireEntrepot In Me.cboCopieTerrFiltre.Items
                 If terr.CodeMuni = selTerr.CodeMuni Then
@@ -260,7 +260,7 @@ Public Class frmGOarchiveEntrepot
             _fromHere = False
         End If
 
-        If sync Then
+        If sync AndAlso Me.cboTerritoire.SelectedItem IsNot Nothing Then
             Dim selTerr As TerritoireEntrepot = Me.cboTerritoire.SelectedItem
             For Each terr As TerritoireEntrepot In Me.cboArchiveTerrFiltre.Items
                 If terr.CodeMuni = selTerr.CodeMuni Then
@@ -480,7 +480,7 @@ Public Class frmGOarchiveEntrepot
                 End If
             Else
                 Dim terr As TerritoireEntrepot = Me.cboTerritoire.SelectedItem
-                nameToSearch = terr.CodeMuni
+                If terr IsNot Nothing Then nameToSearch = terr.CodeMuni
             End If
             If nameToSearch <> "" Then
                 ' Matching is on CodeMuni, the value saved in LastCodemuni, not on the displayed
@@ -1063,7 +1063,8 @@ Public Class frmGOarchiveEntrepot
     End Sub
 
     ''' <summary>
-    ''' Opens Windows Explorer on the archive path with /e,/open.
+    ''' Opens Windows Explorer on the archive path with /e,/open; the path is quoted so that it
+    ''' reaches explorer whole, backslashes and spaces included.
     ''' </summary>
     Private Sub AfficherArchive(ByVal archivePath As String)
         Dim cmd As Boolean
@@ -1078,7 +1079,7 @@ Public Class frmGOarchiveEntrepot
         cmd = False
 
         newprocess.StartInfo.FileName = "explorer"
-        newargs = "/e,/open," & archivePath
+        newargs = "/e,/open,""" & archivePath & """"
         newprocess.StartInfo.Arguments = newargs
         newprocess.Start()
     End Sub
@@ -1443,7 +1444,7 @@ Public Class frmGOarchiveEntrepot
         cmd = False
 
         newprocess.StartInfo.FileName = "explorer"
-        newargs = "/e,/open," & folder
+        newargs = "/e,/open,""" & folder & """"
 
 
         newprocess.StartInfo.Arguments = newargs
