@@ -5,11 +5,13 @@ cd "$(dirname "$0")/.."
 dotnet build GOarchiveEntrepot.slnx -nologo -v q || exit 1
 export MONO_IOMAP=all
 if [ -z "${DISPLAY:-}" ]; then
-    Xvfb :97 -screen 0 1280x1024x24 >/dev/null 2>&1 &
+    displayfile=$(mktemp)
+    Xvfb -displayfd 3 -screen 0 1280x1024x24 3>"$displayfile" >/dev/null 2>&1 &
     xvfb=$!
-    trap 'kill $xvfb' EXIT
-    export DISPLAY=:97
-    sleep 1
+    trap 'kill $xvfb 2>/dev/null' EXIT
+    while [ ! -s "$displayfile" ]; do sleep 0.1; done
+    export DISPLAY=:$(cat "$displayfile")
+    rm -f "$displayfile"
 fi
 runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 out=$(mktemp)
