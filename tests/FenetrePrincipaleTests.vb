@@ -1,5 +1,6 @@
 Imports Daltatia.GOarchive.Entrepot
 Imports GOarchiveEntrepot
+Imports Res = GOarchiveEntrepot.My.Resources.Resources
 
 ''' <summary>
 ''' 004's main window, opened behind the licence on a store the test makes.
@@ -47,6 +48,68 @@ Public Class FenetrePrincipaleTests
             Assert.Equal({"Girardville (92025)", "Normandin (92012)"}, frm.cboTerritoire.Items.Cast(Of TerritoireEntrepot).Select(Function(t) t.AliasTerritoire).ToArray())
             Assert.Equal({"GOcadastre", "GOmatrice"}, frm.clbPaquet.Items.Cast(Of Paquet).Select(Function(p) p.NomPaquet).ToArray())
             Assert.False(frm.butGererEntrepot.Visible)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TriAutocompletionEtatsEtBoutonsSelonLesDroits()
+        For Each t In {("92025", "Girardville (92025)"), ("92012", "Normandin (92012)")}
+            _mgr.Store(New TerritoireEntrepot(t.Item1, t.Item2, t.Item2, "\920\" & t.Item1, "8"))
+        Next
+        Dim moi = _mgr.Utilisateur
+        TestStore.Autoriser(_mgr, moi.Role(_mgr.Connection), Role.AccesEnum.Lecture)
+        Dim autre As New Utilisateur("autre", "Autre", False)
+        _mgr.Store(autre)
+
+        Using frm As New frmGOarchiveEntrepot
+            frm.Show()
+            Ecrans.Attendre()
+            Dim codes = Function() frm.cboTerritoire.Items.Cast(Of TerritoireEntrepot).Select(Function(t) t.CodeMuni).ToArray()
+            frm.ParCodeToolStripMenuItem.PerformClick()
+            Assert.Equal({"92012", "92025"}, codes())
+            frm.ParNomDeMunicipalitéToolStripMenuItem.PerformClick()
+            Assert.Equal({"92025", "92012"}, codes())
+            ' Re-sorted, the combo shows no territory, and an operation asks for one.
+            Assert.Equal("", frm.cboTerritoire.Text)
+            Ecrans.Repondre(Ecrans.Ok)
+            frm.butExecuter.PerformClick()
+            Assert.Equal({Res.MsgSelectionnerTerr}, Ecrans.Messages)
+
+            ' Typing part of a name lists the matching territories under the combo.
+            frm.cboTerritoire.Focus()
+            frm.cboTerritoire.Text = "nor"
+            Dim suggestions = frm.cboTerritoire.Parent.Controls.OfType(Of ListBox).First(Function(l) l IsNot frm.clbPaquet)
+            Assert.True(suggestions.Visible)
+            Assert.Equal({"Normandin (92012)"}, suggestions.Items.Cast(Of String).ToArray())
+
+            ' The panels and buttons for Normandin and GOcadastre, refreshed as a user changing package would.
+            frm.cboTerritoire.SelectedIndex = 1
+            Dim verifier = Sub(entrepot As String, local As String, boutons As String)
+                               frm.clbPaquet.SelectedIndex = 1
+                               frm.clbPaquet.SelectedIndex = 0
+                               Assert.Contains(entrepot, frm.rtbInfoEntrepot.Text)
+                               Assert.Contains(local, frm.rtbInfoLocal.Text)
+                               Assert.Equal(boutons, String.Concat({frm.butExecuter, frm.butPublish, frm.butAnnulerEdit}.Select(Function(b) If(b.Enabled, "E", "-"))))
+                           End Sub
+            verifier(Res.MsgAucunMiseAJour & vbCrLf & Res.MsgDisponibleEdition, Res.MsgAucunTerritoireLocal, "E--")
+            Dim copie As New Copie With {.IdTerritoire = _mgr.TerritoireEntrepotParCode("92012").IdTerritoire, .IdUtilisateur = moi.IdUtilisateur,
+                .Poste = _mgr.Poste, .DateCopie = Now, .NomPaquet = "GOcadastre", .DossierLocal = _dossier}
+            _mgr.Store(copie)
+            verifier(Res.MsgDisponibleEdition, String.Format(Res.FormatCopieLecturePar, "Moi") & vbCrLf & Res.MsgCopieAJour, "E--")
+            copie.Edition = True
+            _mgr.Store(copie)
+            verifier(String.Format(Res.FormatVerrouilleDepuis, copie.DateCopie, "Moi", _mgr.Poste), String.Format(Res.FormatCopieEditionPar, "Moi"), "EEE")
+            copie.IdUtilisateur = autre.IdUtilisateur
+            copie.Poste = "AUTRE"
+            _mgr.Store(copie)
+            verifier(String.Format(Res.FormatVerrouilleDepuis, copie.DateCopie, "Autre", "AUTRE"), Res.MsgAucunTerritoireLocal, "E-E")
+            ' A user with Lecture access may copy, and neither publish nor cancel the edition.
+            moi.Administrateur = False
+            _mgr.Store(moi)
+            verifier("AUTRE", Res.MsgAucunTerritoireLocal, "E--")
+            copie.Edition = False
+            _mgr.Store(copie)
+            verifier(Res.MsgDisponibleLectureSeule, Res.MsgAucunTerritoireLocal, "E--")
         End Using
     End Sub
 

@@ -74,11 +74,13 @@ Public Class CustomAutoCompleteComboBox
                 Return
             End If
 
-            ' The flag is set by SelectionChangeCommitted and cleared by SelectedIndexChanged or
-            ' SelectedValueChanged; while it is set, text changes show no suggestions.
-            If Me.Text <> "" AndAlso Not _userSelect AndAlso Me.CustomAutoCompleteSource IsNot Nothing Then
-                _suggestListBox.DataSource = Me.CustomAutoCompleteSource
+            ' A choice in the drop-down list changes the text while the list is still open; it
+            ' shows no suggestions. (Mono raises SelectionChangeCommitted after the text change, so
+            ' the flag would come too late and then stay set.) The list is shown, and so on its
+            ' parent, before it gets its source: Mono binds no source set before that.
+            If Me.Text <> "" AndAlso Not Me.DroppedDown AndAlso Me.CustomAutoCompleteSource IsNot Nothing Then
                 ShowSuggestListbox()
+                _suggestListBox.DataSource = Me.CustomAutoCompleteSource
             End If
 
         End If

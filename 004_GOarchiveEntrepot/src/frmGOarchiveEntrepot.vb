@@ -448,6 +448,8 @@ Public Class frmGOarchiveEntrepot
     ''' </summary>
     Private Sub LoadTerritoires(ByVal cbo As CustomAutoCompleteComboBox, Optional ByVal allTerr As Boolean = False, Optional ByVal setselected As Boolean = True)
         cbo.Items.Clear()
+        ' Mono's Clear keeps the text, which would still show the territory no longer selected.
+        cbo.Text = ""
         If allTerr Then
             Dim all As New TerritoireEntrepot
             all.AliasTerritoire = My.Resources.LabelTousLesTerritoires
