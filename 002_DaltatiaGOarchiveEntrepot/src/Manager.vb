@@ -620,7 +620,13 @@ Public Class Manager
                        ByVal gonet As GOnetMAJEnum, ByVal reallyDelCopieLoc As Boolean)
         RaiseEvent CopyStarted(String.Format("Publication des données {0} du territoire {1}...", paq.NomPaquet, terr.NomTerritoire))
         Dim cp As New Copie(Connection, terr, paq, Poste)
-        If Not (cp.Edition AndAlso cp.IdUtilisateur = Utilisateur.IdUtilisateur) Then
+        Dim terrLoc As TerritoireLocal = TerritoireLocalParCode(terr.CodeMuni)
+        If cp.IdCopie = -1 AndAlso terrLoc IsNot Nothing AndAlso GetInfoEntrepot(terr, paq, Poste).DerniereArchive Is Nothing Then
+            ' The first publish, which 004 offers with no copy while the store has no archive, sends
+            ' the local territory's data; the copy row it leaves is this user's, for reading.
+            cp.IdUtilisateur = Utilisateur.IdUtilisateur
+            cp.DossierLocal = IO.Path.GetFullPath(terrLoc.TerritoirePath)
+        ElseIf Not (cp.Edition AndAlso cp.IdUtilisateur = Utilisateur.IdUtilisateur) Then
             Refuse("Aucune copie en édition de ces données sur ce poste.")
             Exit Sub
         End If
