@@ -591,6 +591,8 @@ Public Class frmGOarchiveEntrepot
         Me.Text &= " " & Application.ProductVersion.ToString
         InitForm()
         If Not My.Settings.DefaultLocation Then
+            ' Manual, or Mono centres the window after Load and the saved location is lost.
+            Me.StartPosition = FormStartPosition.Manual
             Me.Location = My.Settings.Location
         End If
         If Not My.Settings.DefaultSize Then
