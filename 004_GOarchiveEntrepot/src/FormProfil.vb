@@ -20,8 +20,11 @@ Public Class FormProfil
         If txtNom.Text <> My.Manager.Utilisateur.NomUtilisateur Then
             ' The uniqueness check receives the user object, so the new name has to be set on it
             ' before calling NomUtilisateurExists.
+            Dim ancienNom As String = My.Manager.Utilisateur.NomUtilisateur
             My.Manager.Utilisateur.NomUtilisateur = txtNom.Text
             If Utilisateurs.NomUtilisateurExists(My.Manager.Connection, My.Manager.Utilisateur) Then
+                ' The taken name is not kept, or a second OK would store it unchecked.
+                My.Manager.Utilisateur.NomUtilisateur = ancienNom
                 Dim res As DialogResult = MessageBox.Show("Un utilisateur avec ce nom existe déjà. Changer le nom.", "GOentrepôt - Profil de l'utilisateur", MessageBoxButtons.OK)
                 Exit Sub
             Else
