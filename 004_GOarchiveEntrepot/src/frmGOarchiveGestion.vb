@@ -246,6 +246,11 @@ Public Class frmGOarchiveGestion
     ''' dataset.
     ''' </summary>
     Private Sub dgvPaquets_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles dgvPaquets.CellClick
+        ' Mono raises CellClick before it selects the clicked row, so that row is selected here.
+        If e.RowIndex >= 0 Then
+            dgvPaquets.ClearSelection()
+            dgvPaquets.Rows(e.RowIndex).Selected = True
+        End If
         Dim paq As Paquet = SelectedPaquet()
         If paq Is Nothing Then
             Exit Sub
