@@ -29,12 +29,7 @@ Public Class ApplicationTests
     Public Sub Dispose() Implements IDisposable.Dispose
         _mgr.Connection.Close()
         ConfigFiles.Remove()
-        For Each dossier In {_dossier, _local}
-            For Each f In Directory.GetFiles(dossier, "*", SearchOption.AllDirectories)
-                File.SetAttributes(f, FileAttributes.Normal)
-            Next
-            Directory.Delete(dossier, True)
-        Next
+        TestStore.Supprimer(_dossier, _local)
     End Sub
 
     <Fact>

@@ -37,9 +37,7 @@ Public Class DialoguesTests
             mgr = New Manager
             mgr.Inititialize(_dossier)
         End If
-        mgr.Config.EntrepotPath = _dossier
-        mgr.Config.DefinedEntrepots = New List(Of EntrepotDefinition) From {New EntrepotDefinition With {.EntrepotName = "Essai", .EntrepotPath = _dossier}}
-        GOarchiveEntrepot.My.ModGOarchiveEntrepotApp.Manager = mgr
+        TestStore.PourLaFenetre(mgr, _dossier)
         Return mgr
     End Function
 

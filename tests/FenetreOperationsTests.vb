@@ -17,21 +17,16 @@ Public Class FenetreOperationsTests
     Private ReadOnly _terr As TerritoireEntrepot
 
     Public Sub New()
-        ConfigFiles.Create()
+        _mgr = TestStore.OuvrirAvecNormandin(_dossier, _local)
         ConfigFiles.Execute("InfoAdmin", "INSERT INTO Az_ListMRC VALUES ('02', 'Saguenay', '02920', 'Maria-Chapdelaine', 25000); " &
                             "INSERT INTO Az_ListMuni VALUES ('92012', 'Normandin', 'Ville', '8', 1, 2, 3, 4); " &
                             "INSERT INTO Az_ListMuni VALUES ('92025', 'Girardville', 'Municipalité', '8', 1, 2, 3, 4)")
-        Call New Daltatia.Territoires.Territoires().CreationTerritoire("920_Maria-Chapdelaine", New List(Of String) From {"92012_Normandin"}, _local & "\", "8")
-        _mgr = TestStore.Ouvrir(_dossier)
-        _mgr.Config.EntrepotPath = _dossier
-        _mgr.Config.DefinedEntrepots = New List(Of EntrepotDefinition) From {New EntrepotDefinition With {.EntrepotName = "Essai", .EntrepotPath = _dossier}}
-        GOarchiveEntrepot.My.ModGOarchiveEntrepotApp.Manager = _mgr
-        _terr = New TerritoireEntrepot(_mgr.TerritoireLocalParCode("92012"))
-        _mgr.Store(_terr)
+        TestStore.PourLaFenetre(_mgr, _dossier)
+        _terr = _mgr.TerritoireEntrepotParCode("92012")
         _mgr.Store(New TerritoireEntrepot("92025", "Girardville", "Girardville (92025)", "\920_MariaChapdelaine\92025_Girardville", "8"))
         TestStore.Autoriser(_mgr, _mgr.Utilisateur.Role(_mgr.Connection), Role.AccesEnum.Edition)
         For Each muni In {"92012_Normandin", "92025_Girardville"}
-            Ecrire(Fichier(_dossier, muni), "entrepot")
+            TestStore.Ecrire(Fichier(_dossier, muni), "entrepot")
         Next
     End Sub
 
@@ -39,12 +34,7 @@ Public Class FenetreOperationsTests
         GOarchiveEntrepot.My.ModGOarchiveEntrepotApp.Manager = Nothing
         _mgr.Connection.Close()
         ConfigFiles.Remove()
-        For Each dossier In {_dossier, _local}
-            For Each f In Directory.GetFiles(dossier, "*", SearchOption.AllDirectories)
-                File.SetAttributes(f, FileAttributes.Normal)
-            Next
-            Directory.Delete(dossier, True)
-        Next
+        TestStore.Supprimer(_dossier, _local)
     End Sub
 
     ''' <summary>
@@ -53,12 +43,6 @@ Public Class FenetreOperationsTests
     Private Shared Function Fichier(racine As String, muni As String) As String
         Return Path.Combine(racine, "920_MariaChapdelaine", muni, "Donnees", "GOcadastre", "GOtravail" & muni.Substring(0, 5) & ".mdb")
     End Function
-
-    Private Shared Sub Ecrire(fichier As String, texte As String)
-        Directory.CreateDirectory(Path.GetDirectoryName(fichier))
-        If File.Exists(fichier) Then File.SetAttributes(fichier, FileAttributes.Normal)
-        File.WriteAllText(fichier, texte)
-    End Sub
 
     Private Function Info() As InfoEntrepot
         Return _mgr.GetInfoEntrepot(_terr, _mgr.PaquetParNom("GOcadastre"), _mgr.Poste)
@@ -121,7 +105,7 @@ Public Class FenetreOperationsTests
     Public Sub PremierePublicationDiffuseePuisPublicationSansDiffusion()
         _mgr.Options.QuestionDiffusionWeb(_mgr.Connection) = True
         Dim local = Fichier(_local, "92012_Normandin")
-        Ecrire(local, "local 1")
+        TestStore.Ecrire(local, "local 1")
         Using frm = Ouvrir("92012")
             ' No copy and no archive yet: the local territory's data is published.
             Ecrans.Repondre(Ecrans.Oui, Noter("Initiale"))
@@ -130,7 +114,7 @@ Public Class FenetreOperationsTests
 
             Ecrans.Repondre(Ecrans.Oui)
             frm.butExecuter.PerformClick()
-            Ecrire(local, "local 2")
+            TestStore.Ecrire(local, "local 2")
             ' Released for the others, not diffused.
             Ecrans.Repondre(Ecrans.Oui, Ecrans.Non, Noter("Deuxième"))
             frm.butPublish.PerformClick()
@@ -147,7 +131,7 @@ Public Class FenetreOperationsTests
         Using frm = Ouvrir("92012")
             Ecrans.Repondre(Ecrans.Oui)
             frm.butExecuter.PerformClick()
-            Ecrire(local, "modifié")
+            TestStore.Ecrire(local, "modifié")
             ' The holder loses the changes: the store's data comes back, read-only.
             Ecrans.Repondre(Ecrans.Oui)
             frm.butAnnulerEdit.PerformClick()

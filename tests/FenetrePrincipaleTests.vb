@@ -14,9 +14,7 @@ Public Class FenetrePrincipaleTests
     Public Sub New()
         ConfigFiles.Create()
         _mgr = TestStore.Ouvrir(_dossier)
-        _mgr.Config.EntrepotPath = _dossier
-        _mgr.Config.DefinedEntrepots = New List(Of EntrepotDefinition) From {New EntrepotDefinition With {.EntrepotName = "Essai", .EntrepotPath = _dossier}}
-        GOarchiveEntrepot.My.ModGOarchiveEntrepotApp.Manager = _mgr
+        TestStore.PourLaFenetre(_mgr, _dossier)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

@@ -16,39 +16,23 @@ Public Class OngletsTests
     Private ReadOnly _paq As Paquet
 
     Public Sub New()
-        ConfigFiles.Create()
-        Call New Daltatia.Territoires.Territoires().CreationTerritoire("920_Maria-Chapdelaine", New List(Of String) From {"92012_Normandin"}, _local & "\", "8")
-        _mgr = TestStore.Ouvrir(_dossier)
-        _mgr.Config.EntrepotPath = _dossier
-        _mgr.Config.DefinedEntrepots = New List(Of EntrepotDefinition) From {New EntrepotDefinition With {.EntrepotName = "Essai", .EntrepotPath = _dossier}}
-        _terr = New TerritoireEntrepot(_mgr.TerritoireLocalParCode("92012"))
-        _mgr.Store(_terr)
-        TestStore.Autoriser(_mgr, _mgr.Utilisateur.Role(_mgr.Connection), Role.AccesEnum.Edition)
+        _mgr = TestStore.OuvrirAvecNormandin(_dossier, _local)
+        _terr = _mgr.TerritoireEntrepotParCode("92012")
         _paq = _mgr.PaquetParNom("GOcadastre")
-        Ecrire(Path.Combine(_dossier, "920_MariaChapdelaine", "92012_Normandin", "Donnees", "GOcadastre", "GOtravail92012.mdb"), "travail 1")
-        GOarchiveEntrepot.My.ModGOarchiveEntrepotApp.Manager = _mgr
+        TestStore.Ecrire(Path.Combine(_dossier, "920_MariaChapdelaine", "92012_Normandin", "Donnees", "GOcadastre", "GOtravail92012.mdb"), "travail 1")
+        TestStore.PourLaFenetre(_mgr, _dossier)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         GOarchiveEntrepot.My.ModGOarchiveEntrepotApp.Manager = Nothing
         _mgr.Connection.Close()
         ConfigFiles.Remove()
-        For Each dossier In {_dossier, _local}
-            For Each f In Directory.GetFiles(dossier, "*", SearchOption.AllDirectories)
-                File.SetAttributes(f, FileAttributes.Normal)
-            Next
-            Directory.Delete(dossier, True)
-        Next
+        TestStore.Supprimer(_dossier, _local)
     End Sub
 
     Private Function Local(fichier As String) As String
         Return Path.Combine(_local, "920_MariaChapdelaine", "92012_Normandin", fichier)
     End Function
-
-    Private Shared Sub Ecrire(fichier As String, texte As String)
-        Directory.CreateDirectory(Path.GetDirectoryName(fichier))
-        File.WriteAllText(fichier, texte)
-    End Sub
 
     ''' <summary>
     ''' Picks the combo's first entry whose text holds nom, as a user does.
@@ -75,7 +59,7 @@ Public Class OngletsTests
         _mgr.Store(autre)
         For Each note In {"Première", "Seconde"}
             _mgr.CopyLocal(_terr, _paq, True)
-            Ecrire(Local("Donnees\GOcadastre\GOtravail92012.mdb"), "travail " & note)
+            TestStore.Ecrire(Local("Donnees\GOcadastre\GOtravail92012.mdb"), "travail " & note)
             _mgr.Publish(_terr, _paq, note, True, If(note = "Première", GOnetMAJEnum.Non, GOnetMAJEnum.Tous), False)
         Next
         Dim premiere = _mgr.Archives(_terr, _paq).Single(Function(a) a.Note = "Première")

@@ -14,28 +14,19 @@ Public Class TransfertsTests
     Private ReadOnly _paq As Paquet
 
     Public Sub New()
-        ConfigFiles.Create()
-        Call New Daltatia.Territoires.Territoires().CreationTerritoire("920_Maria-Chapdelaine", New List(Of String) From {"92012_Normandin"}, _local & "\", "8")
-        _mgr = TestStore.Ouvrir(_dossier)
-        _terr = New TerritoireEntrepot(_mgr.TerritoireLocalParCode("92012"))
-        _mgr.Store(_terr)
-        TestStore.Autoriser(_mgr, _mgr.Utilisateur.Role(_mgr.Connection), Role.AccesEnum.Edition)
+        _mgr = TestStore.OuvrirAvecNormandin(_dossier, _local)
+        _terr = _mgr.TerritoireEntrepotParCode("92012")
         _paq = _mgr.PaquetParNom("GOcadastre")
-        Ecrire(Entrepot("GOcadastre92012.gdb\a.gdbtable"), "gdb 1")
-        Ecrire(Entrepot("GOtravail92012.mdb"), "travail 1")
-        Ecrire(Entrepot("GOhistorique92012.mdb"), "historique 1")
-        Ecrire(Entrepot("Commandes\c1.txt"), "commande")
+        TestStore.Ecrire(Entrepot("GOcadastre92012.gdb\a.gdbtable"), "gdb 1")
+        TestStore.Ecrire(Entrepot("GOtravail92012.mdb"), "travail 1")
+        TestStore.Ecrire(Entrepot("GOhistorique92012.mdb"), "historique 1")
+        TestStore.Ecrire(Entrepot("Commandes\c1.txt"), "commande")
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         _mgr.Connection.Close()
         ConfigFiles.Remove()
-        For Each dossier In {_dossier, _local}
-            For Each f In Directory.GetFiles(dossier, "*", SearchOption.AllDirectories)
-                File.SetAttributes(f, FileAttributes.Normal)
-            Next
-            Directory.Delete(dossier, True)
-        Next
+        TestStore.Supprimer(_dossier, _local)
     End Sub
 
     Private Function Entrepot(fichier As String) As String
@@ -45,12 +36,6 @@ Public Class TransfertsTests
     Private Function Local(fichier As String) As String
         Return Path.Combine(_local, "920_MariaChapdelaine", "92012_Normandin", "Donnees", "GOcadastre", fichier)
     End Function
-
-    Private Shared Sub Ecrire(fichier As String, texte As String)
-        Directory.CreateDirectory(Path.GetDirectoryName(fichier))
-        If File.Exists(fichier) Then File.SetAttributes(fichier, FileAttributes.Normal)
-        File.WriteAllText(fichier, texte)
-    End Sub
 
     Private Function Info() As InfoEntrepot
         Return _mgr.GetInfoEntrepot(_terr, _paq, _mgr.Poste)
@@ -104,8 +89,8 @@ Public Class TransfertsTests
         Dim fini As String = Nothing
         AddHandler _mgr.CopyDone, Sub(msg) fini = msg
         Assert.True(_mgr.CopyLocal(_terr, _paq, True))
-        Ecrire(Local("GOtravail92012.mdb"), "travail 2")
-        Ecrire(Local("GOcadastre92012.gdb\a.gdbtable"), "gdb 2")
+        TestStore.Ecrire(Local("GOtravail92012.mdb"), "travail 2")
+        TestStore.Ecrire(Local("GOcadastre92012.gdb\a.gdbtable"), "gdb 2")
         _mgr.Publish(_terr, _paq, "Première", True, GOnetMAJEnum.Tous, False)
         Assert.Equal("Publication terminée.", fini)
         Assert.Equal("travail 2", File.ReadAllText(Entrepot("GOtravail92012.mdb")))
@@ -124,8 +109,8 @@ Public Class TransfertsTests
         Assert.DoesNotContain("RW", String.Join(",", CopieDonnees()))
 
         Assert.True(_mgr.CopyLocal(_terr, _paq, True))
-        Ecrire(Local("GOhistorique92012.mdb"), "historique 2")
-        Ecrire(Local("GOcadastre92012.gdb\a.gdbtable"), "gdb 3")
+        TestStore.Ecrire(Local("GOhistorique92012.mdb"), "historique 2")
+        TestStore.Ecrire(Local("GOcadastre92012.gdb\a.gdbtable"), "gdb 3")
         _mgr.Publish(_terr, _paq, "Deuxième", True, GOnetMAJEnum.Aucun, False)
         Dim deuxieme = _mgr.Archives(_terr, _paq)(0)
         Assert.Equal("Deuxième", deuxieme.Note)
@@ -144,8 +129,8 @@ Public Class TransfertsTests
     Public Sub CopieAnnuleeLaisseLesFichiersLocauxInchanges()
         Assert.True(_mgr.CopyLocal(_terr, _paq, False))
         Dim dateCopie = Info().CopieLocale.DateCopie
-        Ecrire(Entrepot("GOtravail92012.mdb"), "travail 2")
-        Ecrire(Entrepot("GOcadastre92012.gdb\a.gdbtable"), "gdb 2")
+        TestStore.Ecrire(Entrepot("GOtravail92012.mdb"), "travail 2")
+        TestStore.Ecrire(Entrepot("GOcadastre92012.gdb\a.gdbtable"), "gdb 2")
         Dim fichiers = 0
         AddHandler _mgr.CopyProgress, Sub(msg As String, ByRef cancel As Boolean)
                                           fichiers += 1

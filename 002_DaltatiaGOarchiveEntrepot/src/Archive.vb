@@ -91,8 +91,19 @@ Public Class Archive
         If IdArchive = -1 Then
             cmd.CommandText = "INSERT INTO AzArchive ([IdTerritoire], [IdUtilisateur], [NomPaquet], [Poste], [FichierArchive], [DossierOrigine], [Note], [Incremental], [DateArchive], [DateCheckout], [GOnetMAJ]) VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?)"
         Else
-            cmd.CommandText = "UPDATE AzArchive SET " & _
-                String.Join(",", {"IdTerritoire", "IdUtilisateur", "NomPaquet", "Poste", "FichierArchive", "DossierOrigine", "Note", "Incremental", "DateArchive", "DateCheckout", "GOnetMAJ"}.Select(Function(c) ModDb.AddSetParameter(c))) & _
+            cmd.CommandText = _
+                "UPDATE AzArchive SET " & _
+                ModDb.AddSetParameter("IdTerritoire") & "," & _
+                ModDb.AddSetParameter("IdUtilisateur") & "," & _
+                ModDb.AddSetParameter("NomPaquet") & "," & _
+                ModDb.AddSetParameter("Poste") & "," & _
+                ModDb.AddSetParameter("FichierArchive") & "," & _
+                ModDb.AddSetParameter("DossierOrigine") & "," & _
+                ModDb.AddSetParameter("Note") & "," & _
+                ModDb.AddSetParameter("Incremental") & "," & _
+                ModDb.AddSetParameter("DateArchive") & "," & _
+                ModDb.AddSetParameter("DateCheckout") & "," & _
+                ModDb.AddSetParameter("GOnetMAJ") & _
                 " WHERE " & ModDb.AddSetParameter("IdArchive")
             cmd.Parameters.Add(ModDb.CreateParameter("@IdArchive", OleDb.OleDbType.Integer, IdArchive))
         End If

@@ -584,11 +584,10 @@ Public Class Manager
         Try
             Dim entPath As String = StorePath(terr)
             Dim locPath As String = IO.Path.GetFullPath(terrLoc.TerritoirePath)
-            Dim filtres As Donnees = paq.Donnees(Connection) ' FileList reads the loaded filters
-            Dim list As Donnees = paq.FileList(entPath)
+            Dim list As Donnees = FichiersPaquet(paq, entPath)
             If Not edition Then list.SetEdition(False)
-            For Each data As Donnee In list.Filter(True)
-                If CheckLock(Relative(data, entPath).Fichier, terr.IdTerritoire) Then Return Refuse("Récupération refusée : des données sont en édition par un autre utilisateur.")
+            For Each data As Donnee In RelativeList(list.Filter(True), entPath)
+                If CheckLock(data.Fichier, terr.IdTerritoire) Then Return Refuse("Récupération refusée : des données sont en édition par un autre utilisateur.")
             Next
             If CheckApplicationLock(list.ChangePath(entPath, locPath).Existing()) Then Return Refuse("Récupération refusée : des données locales sont utilisées par une application.")
             OverwriteEdition(terr, paq, list, Copies(Poste, terr))
@@ -638,8 +637,7 @@ Public Class Manager
         Try
             Dim entPath As String = StorePath(terr)
             Dim locPath As String = IO.Path.GetFullPath(cp.DossierLocal)
-            Dim filtres As Donnees = paq.Donnees(Connection) ' FileList reads the loaded filters
-            Dim list As Donnees = paq.FileList(locPath).Filter(True)
+            Dim list As Donnees = FichiersPaquet(paq, locPath).Filter(True)
             If CheckApplicationLock(list) Then
                 Refuse("Publication refusée : des données sont utilisées par une application.")
                 Exit Sub
@@ -702,8 +700,7 @@ Public Class Manager
             Dim locPath As String = IO.Path.GetFullPath(terrLoc.TerritoirePath)
             Dim errMsg As String = ""
             If Not ExtractArchiveToTemp(MostRecentArchiveData(terr.IdTerritoire, paq, arch.IdArchive), tempDir, errMsg) Then Return False
-            Dim filtres As Donnees = paq.Donnees(Connection) ' FileList reads the loaded filters
-            Dim list As Donnees = paq.FileList(tempDir)
+            Dim list As Donnees = FichiersPaquet(paq, tempDir)
             If Not edition Then list.SetEdition(False)
             If Not CopyData(list, tempDir, locPath, overwrite:=True) Then Return Refuse("Restauration annulée, les données locales sont inchangées.")
 
@@ -742,19 +739,21 @@ Public Class Manager
     End Function
 
     ''' <summary>
-    ''' The path below root in the store's form, "\Donnees\GOcadastre\a.mdb", which the copy and
-    ''' archive rows hold.
+    ''' The package's files under a folder. FileList reads the package's filters, loaded here.
     ''' </summary>
-    Private Function Relative(ByVal data As Donnee, ByVal root As String) As Donnee
-        Dim rel As Donnee = data.ChangePathDonnee(root, "")
-        rel.Fichier = rel.Fichier.Replace(IO.Path.DirectorySeparatorChar, "\"c)
-        Return rel
+    Private Function FichiersPaquet(ByVal paq As Paquet, ByVal dossier As String) As Donnees
+        Dim filtres As Donnees = paq.Donnees(Connection)
+        Return paq.FileList(dossier)
     End Function
 
+    ''' <summary>
+    ''' The paths below root in the store's form, "\Donnees\GOcadastre\a.mdb", which the copy and
+    ''' archive rows hold.
+    ''' </summary>
     Private Function RelativeList(ByVal list As Donnees, ByVal root As String) As Donnees
-        Dim res As New Donnees
-        For Each data As Donnee In list
-            res.Add(Relative(data, root))
+        Dim res As Donnees = list.ChangePath(root, "")
+        For Each data As Donnee In res
+            data.Fichier = data.Fichier.Replace(IO.Path.DirectorySeparatorChar, "\"c)
         Next
         Return res
     End Function

@@ -70,7 +70,6 @@ Partial Public Class TerritoireEntrepot
 
     Public Sub Store(ByVal conn As DbConnection) Implements IArchiveDbObject.Store
         Dim cmd As DbCommand = conn.CreateCommand
-        Dim fields As String() = {"CodeMuni", "NomTerritoire", "AliasTerritoire", "DossierTerritoire", "Fuseau", "DateCreation"}
         cmd.Parameters.Add(ModDb.CreateParameter("@CodeMuni", OleDbType.VarWChar, CodeMuni))
         cmd.Parameters.Add(ModDb.CreateParameter("@NomTerritoire", OleDbType.VarWChar, NomTerritoire))
         cmd.Parameters.Add(ModDb.CreateParameter("@AliasTerritoire", OleDbType.VarWChar, AliasTerritoire))
@@ -78,9 +77,16 @@ Partial Public Class TerritoireEntrepot
         cmd.Parameters.Add(ModDb.CreateParameter("@Fuseau", OleDbType.VarWChar, Fuseau))
         cmd.Parameters.Add(ModDb.CreateParameter("@DateCreation", OleDbType.Date, ModDb.GetNullableValue(DateCreation)))
         If IdTerritoire = -1 Then
-            cmd.CommandText = "INSERT INTO AzTerritoire (" & String.Join(",", fields) & ") VALUES (?, ?, ?, ?, ?, ?)"
+            cmd.CommandText = "INSERT INTO AzTerritoire ([CodeMuni], [NomTerritoire], [AliasTerritoire], [DossierTerritoire], [Fuseau], [DateCreation]) VALUES (?, ?, ?, ?, ?, ?)"
         Else
-            cmd.CommandText = "UPDATE AzTerritoire SET " & String.Join(",", fields.Select(Function(f) ModDb.AddSetParameter(f))) & _
+            cmd.CommandText = _
+                "UPDATE AzTerritoire SET " & _
+                ModDb.AddSetParameter("CodeMuni") & "," & _
+                ModDb.AddSetParameter("NomTerritoire") & "," & _
+                ModDb.AddSetParameter("AliasTerritoire") & "," & _
+                ModDb.AddSetParameter("DossierTerritoire") & "," & _
+                ModDb.AddSetParameter("Fuseau") & "," & _
+                ModDb.AddSetParameter("DateCreation") & _
                 " WHERE " & ModDb.AddSetParameter("IdTerritoire")
             cmd.Parameters.Add(ModDb.CreateParameter("@IdTerritoire", OleDbType.Integer, IdTerritoire))
         End If
