@@ -111,4 +111,28 @@ Public Class FenetrePrincipaleTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub PremierDemarrageSansGOentrepotOuvreLEntrepotChoisi()
+        Dim fichier = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "GOazimut", "GOentrepot", "GOentrepot.xml")
+        Dim ancien = If(File.Exists(fichier), File.ReadAllText(fichier), Nothing)
+        If ancien IsNot Nothing Then File.Delete(fichier)
+        Try
+            ' With no GOentrepot.xml, Setup.Execute sets the chosen store, saves it and opens it.
+            Dim mgr As New Manager
+            mgr.Config.EntrepotPath = _dossier
+            mgr.Config.Save()
+            mgr.Inititialize("")
+            GOarchiveEntrepot.My.ModGOarchiveEntrepotApp.Manager = mgr
+            Using frm As New frmGOarchiveEntrepot
+                frm.Show()
+                Ecrans.Attendre()
+                Assert.Equal(Path.GetFileName(_dossier), frm.lblEntrepotName.Text)
+            End Using
+            mgr.Connection.Close()
+            Assert.Contains("<EntrepotName>" & Path.GetFileName(_dossier) & "</EntrepotName>", File.ReadAllText(fichier))
+        Finally
+            If ancien Is Nothing Then File.Delete(fichier) Else File.WriteAllText(fichier, ancien)
+        End Try
+    End Sub
+
 End Class

@@ -53,7 +53,7 @@ Public Class Config
         Return dirInfo.Name
     End Function
 
-    Private _definedEntrepots As List(Of EntrepotDefinition)
+    Private _definedEntrepots As New List(Of EntrepotDefinition)
     Private _configFilePath As String
     Public Property DefinedEntrepots As List(Of EntrepotDefinition)
         Get
@@ -108,6 +108,11 @@ Public Class Config
     ''' is private and is not written.
     ''' </summary>
     Public Sub Save()
+        ' As Load does, the current entrepot is defined under its folder's name when none has its
+        ' path, so the first save, made with no GOentrepot.xml yet, holds it too.
+        If Not String.IsNullOrEmpty(_entrepotPath) AndAlso Not _definedEntrepots.Exists(Function(ent) ent.EntrepotPath = _entrepotPath) Then
+            _definedEntrepots.Add(New EntrepotDefinition With {.EntrepotPath = _entrepotPath, .EntrepotName = GetNameFromPath(_entrepotPath)})
+        End If
         If System.IO.File.Exists(ConfigFilePath) Then
             System.IO.File.Delete(ConfigFilePath)
         End If
