@@ -32,6 +32,19 @@ Public Class EntrepotTests
 
         Dim ex = Assert.Throws(Of Exception)(Sub() Call New Manager().Inititialize(Path.Combine(_dossier, "vide")))
         Assert.StartsWith("La base de données de l'entrepôt est introuvable ou inacessible", ex.Message)
+
+        ' A store from before step 23, opened again while its user, with no role yet, is logged in:
+        ' the step gives every user, the logged-in one too, the new default role.
+        mgr.Store(New Utilisateur(mgr.NomUtilisateur, "Moi", True))
+        Assert.Null(mgr.Utilisateur.Role(mgr.Connection))
+        For Each requete In {"DROP TABLE AzRolePaquet", "ALTER TABLE AzRoleTerritoire DROP COLUMN Acces", "ALTER TABLE AzRole ADD COLUMN AccesGOcadastre TEXT(2)",
+                         "ALTER TABLE AzRole ADD COLUMN AccesGOmatrice TEXT(2)", "DELETE FROM AzSchemaInfo WHERE Version = 23"}
+            Dim cmd = mgr.Connection.CreateCommand()
+            cmd.CommandText = requete
+            cmd.ExecuteNonQuery()
+        Next
+        mgr.Inititialize(_dossier)
+        Assert.Equal(TestStore.Table(mgr, "SELECT IdRole FROM AzUtilisateur"), {CStr(mgr.Utilisateur.Role(mgr.Connection).IdRole)})
     End Sub
 
     <Fact>
@@ -47,8 +60,13 @@ Public Class EntrepotTests
 
         Dim cadastre = mgr.PaquetParNom("gocadastre")
         cadastre.Description = "Cadastre"
+        ' Its filters, loaded, are written back as they were, the forced writable one too.
+        Dim filtres = Function(p As Paquet) p.Donnees(mgr.Connection).Select(Function(d) d.Fichier & "|" & d.Edition & "|" & d.ForcerRW).ToArray()
+        Dim avant = filtres(cadastre)
         mgr.Store(cadastre)
         Assert.Equal("Cadastre", mgr.PaquetParNom("GOcadastre").Description)
+        Assert.Equal(avant, filtres(mgr.PaquetParNom("GOcadastre")))
+        Assert.Contains("Donnees\GOcadastre\Commandes\*.*|False|True", avant)
         Dim matrice = mgr.PaquetParNom("GOmatrice")
 
         ' The current user's role: every package, territory 1 only, read-only.
@@ -56,6 +74,15 @@ Public Class EntrepotTests
         role.RoleTerritoires(mgr.Connection).Init(New Territoires From {t1}, Role.AccesEnum.Lecture)
         role.RolePaquets(mgr.Connection).First(Function(rp) rp.IdPaquet = matrice.IdPaquet).Acces = Role.AccesEnum.Exclu
         mgr.Store(role)
+        ' A right deleted then stored again is a new row of the same role.
+        Dim droitPaquet = role.RolePaquets(mgr.Connection).First(Function(rp) rp.IdPaquet = cadastre.IdPaquet)
+        Dim droitTerritoire = role.RoleTerritoires(mgr.Connection).First(Function(rt) rt.IdTerritoire = t1.IdTerritoire)
+        For Each droit As IArchiveDbObject In {droitPaquet, droitTerritoire}
+            mgr.Delete(droit)
+            mgr.Store(droit)
+        Next
+        Assert.Equal({role.IdRole & "|RW"}, TestStore.Table(mgr, "SELECT IdRole, Acces FROM AzRolePaquet WHERE IdRolePaquet = " & droitPaquet.IdRolePaquet))
+        Assert.Equal({role.IdRole & "|RO"}, TestStore.Table(mgr, "SELECT IdRole, Acces FROM AzRoleTerritoire WHERE IdRoleTerritoire = " & droitTerritoire.IdRoleTerritoire))
         Dim relu = New Manager()
         relu.Inititialize(_dossier)
         Dim roleRelu = relu.Utilisateur.Role(relu.Connection)
@@ -102,6 +129,8 @@ Public Class EntrepotTests
         options.CreationTerritoireLocal(mgr.Connection) = True
         Dim profil = mgr.Utilisateur.ProfilParametres(mgr.Connection)
         profil.PaquetIsVisible("GOmatrice") = False
+        ' A package whose name begins another's has an entry of its own.
+        profil.PaquetIsVisible("GO") = True
         profil.DeleteAfterPublish = True
         profil.LastCodemuni = "92012"
         profil.Store(mgr.Connection)
@@ -121,6 +150,19 @@ Public Class EntrepotTests
         Assert.True(profilRelu.DeleteAfterPublish)
         Assert.Equal("92012", profilRelu.LastCodemuni)
         Assert.DoesNotContain("GOmatrice", profilRelu.VisiblePaquets(relu.Paquets).Select(Function(p) p.NomPaquet))
+
+        ' Options missing from the store are created at their first set, once, and the list reads them.
+        Dim vider = relu.Connection.CreateCommand()
+        vider.CommandText = "DELETE FROM AzOptions"
+        vider.ExecuteNonQuery()
+        Dim sansOptions = relu.Options
+        For i = 1 To 2
+            sansOptions.QuestionDiffusionWeb(relu.Connection) = True
+            sansOptions.AdminiRequisDiffusionWeb(relu.Connection) = True
+            sansOptions.CreationTerritoireLocal(relu.Connection) = True
+        Next
+        Assert.True(sansOptions.QuestionDiffusionWeb AndAlso sansOptions.AdminiRequisDiffusionWeb AndAlso sansOptions.CreationTerritoireLocal)
+        Assert.Equal(3, TestStore.Table(relu, "SELECT NomOption FROM AzOptions").Length)
     End Sub
 
     <Fact>

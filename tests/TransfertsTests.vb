@@ -123,6 +123,11 @@ Public Class TransfertsTests
         Assert.True(New FileInfo(Local("GOcadastre92012.gdb\a.gdbtable")).IsReadOnly)
         Assert.Equal(premiere.IdArchive, Info().CopieLocale.IdArchive)
         Assert.False(Info().CopieLocaleAJour)
+        ' The restore left no archive open: each one can be opened alone.
+        For Each arch In {premiere, deuxieme}
+            Using New FileStream(arch.FichierArchiveFull(_mgr), FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+            End Using
+        Next
     End Sub
 
     <Fact>

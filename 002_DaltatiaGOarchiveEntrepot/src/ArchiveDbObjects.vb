@@ -441,9 +441,9 @@ Partial Public Class UpdateSchema
             cmd.ExecuteNonQuery()
 
             If Manager.Utilisateur IsNot Nothing Then
-                ' reset = True reloads the current user's role from the database instead of
-                ' returning any role cached before this step.
-                role = Manager.Utilisateur.Role(Manager.Connection, True)
+                ' The current user gets the new role itself, with its id: the role id the user
+                ' object held before this step may be unset or outdated.
+                Manager.Utilisateur.Role = role
             End If
 
             UpdateSchemaInfo("23")
@@ -597,6 +597,7 @@ Public Class Utilisateur
         If reader.Read Then
             InitFromReader(reader)
         Else
+            reader.Close()
             Throw New Exception(String.Format("Définition de l'utilisateur id={0} n'a pas pu être récupéré.", id))
         End If
         reader.Close()

@@ -289,6 +289,7 @@ Imports System.IO
         ' calling thread.
         zip.ParallelDeflateThreshold = -1
         zip.Save(archFile)
+        zip.Dispose()
     End Sub
 
 End Class

@@ -1022,10 +1022,12 @@ Public Class Manager
         prevArch = ""
         Dim zip As ZipFile = Nothing
         For Each arch In archList
-            ' The zip is opened again only when the archive file changes from the previous row.
-            ' Rows are ordered by date, so the same archive can be opened more than once.
+            ' The zip is opened again only when the archive file changes from the previous row,
+            ' the previous one closed first. Rows are ordered by date, so the same archive can be
+            ' opened more than once.
             If arch.ArchiveFichier <> prevArch Then
                 prevArch = arch.ArchiveFichier
+                If zip IsNot Nothing Then zip.Dispose()
                 zip = New Ionic.Zip.ZipFile(arch(Me))
             End If
             ' Zip entry names use forward slashes and no leading separator. Everything up to the
@@ -1044,6 +1046,7 @@ Public Class Manager
                 End If
             Next
         Next
+        zip.Dispose()
         Return True
     End Function
 

@@ -31,9 +31,13 @@ Public Class OptionsEntrepot
             Return (opt IsNot Nothing AndAlso opt.GetBooleanValue)
         End Get
         Set(value As Boolean)
-            ' The option must already be in the list. Unlike AdminiRequisDiffusionWeb, no row is
-            ' created here.
+            ' A missing option is created and added to the list, as in AdminiRequisDiffusionWeb.
             Dim opt As OptionEntrepot = FindOption(OptionDiffusionWeb)
+            If opt Is Nothing Then
+                opt = New OptionEntrepot()
+                opt.NomOption = OptionDiffusionWeb
+                Me.Add(opt)
+            End If
             ' Stored as lowercase "vrai"/"faux", which GetBooleanValue reads back ignoring case.
             opt.Valeur = IIf(value, "vrai", "faux")
             opt.Store(conn)
@@ -58,10 +62,12 @@ Public Class OptionsEntrepot
         End Get
         Set(value As Boolean)
             Dim opt As OptionEntrepot = FindOption(AdminRequisDiffusionWeb)
-            ' A missing option is created with IdOption -1, so Store inserts it.
+            ' A missing option is created with IdOption -1, so Store inserts it, and added to the
+            ' list, so the getter and later sets find it.
             If opt Is Nothing Then
                 opt = New OptionEntrepot()
                 opt.NomOption = AdminRequisDiffusionWeb
+                Me.Add(opt)
             End If
             opt.Valeur = IIf(value, "vrai", "faux")
             opt.Store(conn)
@@ -80,8 +86,13 @@ Public Class OptionsEntrepot
             Return (opt IsNot Nothing AndAlso opt.GetBooleanValue)
         End Get
         Set(value As Boolean)
-            ' Here only the option is written. No package is flagged.
+            ' Here only the option is written, created when missing. No package is flagged.
             Dim opt As OptionEntrepot = FindOption(OptionCreationTerrLocal)
+            If opt Is Nothing Then
+                opt = New OptionEntrepot()
+                opt.NomOption = OptionCreationTerrLocal
+                Me.Add(opt)
+            End If
             opt.Valeur = IIf(value, "vrai", "faux")
             opt.Store(conn)
         End Set

@@ -339,7 +339,12 @@ Public Class Paquet
 
             cmd.ExecuteNonQuery()
 
-            cmd.CommandText = "INSERT INTO AzPaquetDonnee (IdPaquet,FiltreDonnee,AccesDonnee) VALUES ( ?, ?, ?)"
+            ' ForcerRW exists from schema version 5 onward.
+            If Entrepot.UpdateSchema.SchemaVersion >= 5 Then
+                cmd.CommandText = "INSERT INTO AzPaquetDonnee (IdPaquet,FiltreDonnee,AccesDonnee,ForcerRW) VALUES ( ?, ?, ?, ?)"
+            Else
+                cmd.CommandText = "INSERT INTO AzPaquetDonnee (IdPaquet,FiltreDonnee,AccesDonnee) VALUES ( ?, ?, ?)"
+            End If
             For Each donneeCourante As Donnee In _donnees
                 cmd.Parameters.Clear()
 
@@ -351,6 +356,11 @@ Public Class Paquet
 
                 p = CreateParameter("@AccesDonnee", OleDb.OleDbType.VarWChar, IIf(donneeCourante.Edition, "RW", "RO"))
                 cmd.Parameters.Add(p)
+
+                If Entrepot.UpdateSchema.SchemaVersion >= 5 Then
+                    p = CreateParameter("@ForcerRW", OleDb.OleDbType.Boolean, donneeCourante.ForcerRW)
+                    cmd.Parameters.Add(p)
+                End If
 
                 cmd.ExecuteNonQuery()
             Next

@@ -54,14 +54,14 @@ Public Class ProfilParametres
     ''' </summary>
     Public Property PaquetIsVisible(ByVal nomPaq As String) As Boolean
         Get
-            ' StartsWith means the first entry whose key begins with this text is the one used.
-            Dim profil = Me.FirstOrDefault(Function(p) p.Parametre.StartsWith(_paquetPrefix & nomPaq))
+            ' The whole key must match: "paquet=GO" is not the entry of "paquet=GOmatrice".
+            Dim profil = Me.FirstOrDefault(Function(p) p.Parametre = _paquetPrefix & nomPaq)
             If profil Is Nothing Then Return True
             ' The comparison ignores case; any value other than "oui" reads as False.
             Return profil.Valeur.ToUpper = "OUI"
         End Get
         Set(ByVal value As Boolean)
-            Dim profil = Me.FirstOrDefault(Function(p) p.Parametre.StartsWith(_paquetPrefix & nomPaq))
+            Dim profil = Me.FirstOrDefault(Function(p) p.Parametre = _paquetPrefix & nomPaq)
             If profil Is Nothing Then
                 profil = New ProfilParametre
                 profil.IdUtilisateur = _idUtil

@@ -67,6 +67,7 @@ Public Class Role
         If r.Read Then
             Call InitFromReader(r)
         Else
+            r.Close()
             Throw New Exception("Role correspondant à l'identifiant n'existe pas : " & idrole)
         End If
         r.Close()

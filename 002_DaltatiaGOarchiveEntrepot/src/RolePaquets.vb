@@ -106,7 +106,7 @@ Public Class RolePaquet
             Dim param As DbParameter = CreateParameter("@IdRolePaquet", OleDb.OleDbType.Integer, IdRolePaquet)
             cmd.Parameters.Add(param)
             cmd.ExecuteNonQuery()
-            IdRole = -1
+            IdRolePaquet = -1
         End With
     End Sub
 End Class

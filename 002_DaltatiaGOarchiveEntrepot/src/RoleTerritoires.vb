@@ -103,7 +103,7 @@ Public Class RoleTerritoire
             Dim param As DbParameter = CreateParameter("@IdRoleTerritoire", OleDb.OleDbType.Integer, IdRoleTerritoire)
             cmd.Parameters.Add(param)
             cmd.ExecuteNonQuery()
-            IdRole = -1
+            IdRoleTerritoire = -1
         End With
     End Sub
 End Class
