@@ -66,8 +66,13 @@ Public Class TerritoiresTests
 
         ' The same municipality again: no second row.
         Assert.True(New Territoires().CreationTerritoire("920_Maria-Chapdelaine", New List(Of String) From {"92012_Normandin"}, _root, "8"))
-        ' Without MRC, the territory folder sits right under the root folder.
-        Assert.True(New Territoires().CreationTerritoire("", New List(Of String) From {"92025_Girardville"}, _root, "8"))
+        ' Without MRC, the territory folder sits right under the root folder. Added to a loaded
+        ' list, it is what LoadData reads.
+        Assert.True(terrs.CreationTerritoire("", New List(Of String) From {"92025_Girardville"}, _root, "8"))
+        Dim relus As New Territoires
+        relus.LoadData()
+        Dim decrire = Function(t As Territoire) String.Join("|", t.NomTerritoire, t.Alias, t.CodeMunicipalite, t.BaseDirectory, t.Fuseau, String.Join(",", t.ListeCodes))
+        Assert.Equal(relus.Select(decrire), terrs.Select(decrire))
         Assert.True(Directory.Exists(Path.Combine(_root, "92025_Girardville", "Donnees", "GOinfra")))
         Assert.Equal({"1|92012_Normandin", "2|92025_Girardville"}, ConfigFiles.Rows("ParamGDB", "SELECT NoPrep, NomTerritoire FROM AzTerrPrep ORDER BY NoPrep"))
         Assert.Equal({"3|" & _root}, ConfigFiles.Rows("ParamGDB", "SELECT NoParam, Valeur FROM AzTerrPrepParam WHERE NoPrep = 2 AND NoParam = 3"))
@@ -97,6 +102,13 @@ Public Class TerritoiresTests
         Assert.Equal({"92025_Girardville"}, ConfigFiles.Rows("ParamGDB", "SELECT NomTerritoire FROM AzTerrPrep"))
         Assert.Equal({"92025_Girardville"}, ConfigFiles.Rows("DBAdminTerr", "SELECT NameTerritoire FROM Territoires"))
         Assert.Equal({"2"}, ConfigFiles.Rows("DBAdminTerr", "SELECT DISTINCT idTerritoire FROM RelTerrParametersByTerr"))
+        Assert.Equal({"2"}, ConfigFiles.Rows("ParamGDB", "SELECT DISTINCT NoPrep FROM AzTerrPrepParam"))
+
+        ' Both removed, a new territory takes number 1 again and is read with its own rows only.
+        terrs.Remove(terrs.First())
+        Call New Territoires().CreationTerritoire("", New List(Of String) From {"91005_Roberval"}, _root, "8")
+        terrs.LoadData()
+        Assert.Equal("91005_Roberval|91005", String.Join("|", Assert.Single(terrs).NomTerritoire, Assert.Single(terrs).CodeMunicipalite))
     End Sub
 
     <Fact>

@@ -342,10 +342,11 @@ Public Class Territoires
             'Ajout à la liste des territoires existants
             If _listTerritoires Is Nothing Then
                 ' If the list was never loaded, everything is read from the database, which now
-                ' holds the new territory. Otherwise the new one is appended without rereading.
+                ' holds the new territory. Otherwise the new one is appended without rereading,
+                ' with the suffix, base path and code list that LoadData would read.
                 Me.LoadData()
             Else
-                Dim NewTerr As Territoire = New Territoire(sDirName, sTerrNameAlias, sMuniListCodes, sDirName, sFuseau, "")
+                Dim NewTerr As Territoire = New Territoire(sDirName, sTerrNameAlias, sMuniSuffixe, sBasePath, sFuseau, sMuniListCodes)
                 _listTerritoires.Add(NewTerr)
             End If
 
@@ -366,8 +367,9 @@ Public Class Territoires
     End Sub
 
     ''' <summary>
-    ''' Deletes every AzTerrPrep row whose NomTerritoire matches. GetParamGDBPath runs outside the
-    ''' Try, so a missing file reaches the caller as InvalidOperationException, unwrapped.
+    ''' Deletes every AzTerrPrep row whose NomTerritoire matches, and its AzTerrPrepParam rows.
+    ''' GetParamGDBPath runs outside the Try, so a missing file reaches the caller as
+    ''' InvalidOperationException, unwrapped.
     ''' </summary>
     Private Function DeleteTerr(ByVal terr As Territoire) As Boolean
         Dim cmdDelTerr As OleDb.OleDbCommand
@@ -387,6 +389,13 @@ Public Class Territoires
             cmdDelTerr.CommandText = "DELETE FROM " & Tbl_Terr & " WHERE NomTerritoire = ?;"
             Dim param As New OleDb.OleDbParameter("@NomTerritoire", terr.NomTerritoire)
             cmdDelTerr.Parameters.Add(param)
+
+            ' Its AzTerrPrepParam rows go first, or a new territory given the same NoPrep would
+            ' join them.
+            Dim cmdDelParam As OleDb.OleDbCommand = cn.CreateCommand
+            cmdDelParam.CommandText = "DELETE FROM " & Tbl_Param & " WHERE NoPrep IN (SELECT NoPrep FROM " & Tbl_Terr & " WHERE NomTerritoire = ?);"
+            cmdDelParam.Parameters.Add(New OleDb.OleDbParameter("@NomTerritoire", terr.NomTerritoire))
+            cmdDelParam.ExecuteNonQuery()
 
             cmdDelTerr.ExecuteNonQuery()
 
@@ -591,6 +600,8 @@ Public Class Territoires
             cmdCreateTerrNet.Parameters.AddWithValue("@TerrParamValue", sBasePath & "\" & sNomTerr & "\Donnees\GOmatrice")
             cmdCreateTerrNet.ExecuteNonQuery()
             cmdCreateTerrNet.Parameters.Clear()
+
+            cn.Close()
 
             Return True
 
