@@ -92,11 +92,14 @@ Public Class DialoguesTests
             frm.Show()
             Ecrans.Attendre()
             ' Defining a store runs Setup.Execute, which the licence refuses: the dialog stays open.
-            ' The store "Ancien" is removed from the list.
+            ' The store "Ancien" is removed from the list. "Autre" is changed in its dialog, answered
+            ' OK here as after its setup.
             Ecrans.Repondre(Ensuite(Of FormSelectEntrepots)(Sub(liste)
                                 liste.Button1.PerformClick()
                                 Choisir(liste.dgvDefinedEntrepots, Function(r) r.DataBoundItem.EntrepotName = "Ancien")
                                 liste.Button2.PerformClick()
+                                Dim ligne = liste.dgvDefinedEntrepots.Rows.Cast(Of DataGridViewRow).First(Function(r) r.DataBoundItem Is autre).Index
+                                GetType(DataGridView).GetMethod("OnCellDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(liste.dgvDefinedEntrepots, {New DataGridViewCellEventArgs(0, ligne)})
                                 liste.Cancel_Button.PerformClick()
                             End Sub),
                             Ensuite(Of FormDefineEntrepot)(Sub(def)
@@ -106,9 +109,15 @@ Public Class DialoguesTests
                                 defineResteOuverte = def.Visible
                                 def.Cancel_Button.PerformClick()
                             End Sub),
-                            Ecrans.Ok)
+                            Ecrans.Ok,
+                            Sub(def)
+                                _dialogues.Add(def)
+                                CType(def, FormDefineEntrepot).DefinedEntrepot.EntrepotPath &= "2"
+                                def.DialogResult = DialogResult.OK
+                            End Sub)
             frm.butSelectPathEntrepot.PerformClick()
             Assert.Equal(Licence, Ecrans.Messages(2))
+            Assert.Contains("<EntrepotPath>" & autre.EntrepotPath & "</EntrepotPath>", File.ReadAllText(_config))
             Assert.True(defineResteOuverte)
             Assert.Equal({"Essai", "Autre"}, _mgr.Config.DefinedEntrepots.Select(Function(d) d.EntrepotName).ToArray())
             Assert.Contains("<EntrepotName>Autre</EntrepotName>", File.ReadAllText(_config))

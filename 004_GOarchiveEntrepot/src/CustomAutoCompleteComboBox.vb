@@ -16,6 +16,10 @@ Public Class CustomAutoCompleteComboBox
     }
 
     Private _suggestListBoxInit As Boolean = False
+    ''' <summary>
+    ''' The list's font, made once rather than at each showing.
+    ''' </summary>
+    Private Shared ReadOnly SuggestFont As New Font("Segoe UI", 9)
     Private _userSelect As Boolean = False
     ''' <summary>
     ''' ProcessCmdKey compares the whole keyData, so these keys count only without Shift, Ctrl or
@@ -138,7 +142,7 @@ Public Class CustomAutoCompleteComboBox
             _suggestListBoxInit = True
         End If
         _suggestListBox.Width = Me.Width
-        _suggestListBox.Font = New Font("Segoe UI", 9)
+        _suggestListBox.Font = SuggestFont
         _suggestListBox.Visible = True
     End Sub
 

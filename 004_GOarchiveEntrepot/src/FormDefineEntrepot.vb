@@ -87,6 +87,7 @@ Public Class FormDefineEntrepot
         If o.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
             textbox.Text = o.SelectedPath
         End If
+        o.Dispose()
 
     End Sub
 

@@ -86,6 +86,8 @@ Public Class FormSelectEntrepots
         Dim ff As New FormDefineEntrepot()
         ff.DefinedEntrepot = CType(Me.dgvDefinedEntrepots.Rows(e.RowIndex).DataBoundItem, EntrepotDefinition)
         If ff.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
+        ' The definition was changed in place; it is saved, as an added or removed one is.
+        Manager.Config.Save()
         Me._binding.ResetBindings(False)
         For Each row As DataGridViewRow In Me.dgvDefinedEntrepots.Rows
             If ff.DefinedEntrepot Is row.DataBoundItem Then

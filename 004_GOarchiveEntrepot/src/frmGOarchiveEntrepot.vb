@@ -136,9 +136,9 @@ Public Class frmGOarchiveEntrepot
             Next
             Me.cboCopieUtilFiltre.SelectedIndex = 0
 
-            Me.cboCopieTerrFiltre.Width = Me.dgvArchives.Columns(1).Width
-            Me.cboCopiePaqFiltre.Width = Me.dgvArchives.Columns(2).Width
-            Me.cboCopieUtilFiltre.Width = Me.dgvArchives.Columns(3).Width
+            Me.cboCopieTerrFiltre.Width = Me.dgvCopies.Columns(1).Width
+            Me.cboCopiePaqFiltre.Width = Me.dgvCopies.Columns(2).Width
+            Me.cboCopieUtilFiltre.Width = Me.dgvCopies.Columns(3).Width
 
             _copieInitialized = True
             _fromHere = False

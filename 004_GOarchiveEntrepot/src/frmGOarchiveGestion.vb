@@ -141,6 +141,7 @@ Public Class frmGOarchiveGestion
         If rep = Windows.Forms.DialogResult.OK Then
             LoadUtilisateurs()
         End If
+        frm.Dispose()
     End Sub
 
     Private Sub butAjouterUtil_Click(sender As Object, e As EventArgs) Handles butAjouterUtil.Click
@@ -284,8 +285,9 @@ Public Class frmGOarchiveGestion
                                                               MessageBoxButtons.YesNo, _
                                                               MessageBoxIcon.Question)
 
+                    ' Nothing was added yet, so No ends here with no message.
                     If rep = Windows.Forms.DialogResult.No Then
-                        Exit For
+                        Exit Sub
                     End If
                 End If
 
@@ -493,8 +495,10 @@ Public Class frmGOarchiveGestion
             obj.Acces = perm
             obj.Store(My.ModGOarchiveEntrepotApp.Manager.Connection)
         Next
-        ' Repainting re-runs CellFormatting, which shows the new permission text.
+        ' Repainting re-runs CellFormatting, which shows the new permission text. The buttons and
+        ' the combined permission follow the new permission as they follow a new selection.
         dgv.Refresh()
+        If dgv Is dgvRolePaquets Then dgvRolePaquets_SelectionChanged(dgv, EventArgs.Empty) Else dgvRoleTerritoires_SelectionChanged(dgv, EventArgs.Empty)
     End Sub
 
     Private Sub butPaquetExclure_Click(sender As Object, e As EventArgs) Handles butPaquetExclure.Click

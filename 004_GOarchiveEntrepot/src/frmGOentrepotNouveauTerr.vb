@@ -119,6 +119,7 @@ Public Class frmGOentrepotNouveauTerr
         If (dlg.ShowDialog() = System.Windows.Forms.DialogResult.OK) Then
             textbox.Text = dlg.SelectedPath
         End If
+        dlg.Dispose()
     End Sub
 
     Private Sub butSelectPathEntrepot_Click(sender As System.Object, e As System.EventArgs) Handles butSelectPathEntrepot.Click
