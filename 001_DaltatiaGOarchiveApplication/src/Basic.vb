@@ -279,6 +279,8 @@ Public Class Basic
 
         Dim form As New frmNote
         Dim he2 As DialogResult = form.ShowDialog()
+        Dim note As String = form.Note
+        form.Dispose()
         ' Cancelling the note stops before the progress form opens, so nothing is published.
         If he2 = Windows.Forms.DialogResult.Cancel Then Return
 
@@ -289,7 +291,7 @@ Public Class Basic
         frm2.Show(ownerForm)
 
         '----- Faire la publication -----
-        mgr.Publish(terr, paq, form.Note, bDelCopieLoc, GOnetMAJAVerifier, reallybDelCopieLoc)
+        mgr.Publish(terr, paq, note, bDelCopieLoc, GOnetMAJAVerifier, reallybDelCopieLoc)
 
     End Sub
 

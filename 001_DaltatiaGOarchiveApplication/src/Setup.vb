@@ -186,8 +186,8 @@ Public Class Setup
                 msg += ControlChars.NewLine + My.Resources.MsgAucunAdmin
             End If
 
-            Dim dr As DialogResult = MessageBox.Show(msg, My.Resources.TitleBDEntrepot, MessageBoxButtons.OK)
-            If dr = Windows.Forms.DialogResult.No Then Return False
+            MessageBox.Show(msg, My.Resources.TitleBDEntrepot, MessageBoxButtons.OK)
+            Return False
         End If
         Return True
     End Function
