@@ -1,4 +1,3 @@
-Imports GOarchiveEntrepot.My.ModGOarchiveEntrepotApp
 Imports System.IO
 Imports Daltatia.GOarchive.Application
 Imports Daltatia.GOarchive.Entrepot

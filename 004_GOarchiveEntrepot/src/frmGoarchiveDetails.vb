@@ -1,4 +1,3 @@
-Imports GOarchiveEntrepot.My.ModGOarchiveEntrepotApp
 Imports Daltatia.GOarchive.Entrepot
 
 ''' <summary>
