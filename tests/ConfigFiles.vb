@@ -1,8 +1,8 @@
 Imports Mono.Data.Sqlite
 
 ''' <summary>
-''' The territory configuration files that 003 reads under /usr/share/GOazimut/Config (Mono's
-''' CommonApplicationData), made from the SQL scripts shipped in 003_DaltatiaTerritoires/config.
+''' The territory configuration files that Daltatia.Territoires reads under /usr/share/GOazimut/Config (Mono's
+''' CommonApplicationData), made from the SQL scripts shipped in DaltatiaTerritoires/config.
 ''' A test calls Create, fills the files with Execute, reads them back with Rows, then calls Remove.
 ''' Names are the file names without ".mdb": ParamGDB, DBAdminTerr, InfoAdmin.
 ''' </summary>

@@ -4,7 +4,7 @@ Imports Res = GOarchiveEntrepot.My.Resources.Resources
 
 ''' <summary>
 ''' 004's main window behind the licence: the copies and archives tabs, and the package menu, on a
-''' store with the local territory Normandin made by 003.
+''' store with the local territory Normandin made by Daltatia.Territoires.
 ''' </summary>
 Public Class OngletsTests
     Implements IDisposable

@@ -1,7 +1,7 @@
 Imports Daltatia.Territoires
 
 ''' <summary>
-''' Territoires and MRCInfos through 003's own code, on configuration files each test creates.
+''' Territoires and MRCInfos through Daltatia.Territoires' own code, on configuration files each test creates.
 ''' </summary>
 Public Class TerritoiresTests
     Implements IDisposable

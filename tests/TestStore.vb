@@ -45,7 +45,7 @@ Module TestStore
 
     ''' <summary>
     ''' A manager as Ouvrir gives, with the configuration files and the local territory Normandin
-    ''' (92012) made by 003 under local and stored, which the user's role reaches in edition.
+    ''' (92012) made by Daltatia.Territoires under local and stored, which the user's role reaches in edition.
     ''' </summary>
     Public Function OuvrirAvecNormandin(dossier As String, local As String) As Manager
         ConfigFiles.Create()

@@ -1,7 +1,7 @@
 Imports Daltatia.GOarchive.Entrepot
 
 ''' <summary>
-''' Manager.CopyLocal, Publish and RestoreArchive between a store and a local territory made by 003,
+''' Manager.CopyLocal, Publish and RestoreArchive between a store and a local territory made by Daltatia.Territoires,
 ''' with package GOcadastre: a file geodatabase and plain files.
 ''' </summary>
 Public Class TransfertsTests
