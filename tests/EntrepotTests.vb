@@ -1,7 +1,7 @@
 Imports Daltatia.GOarchive.Entrepot
 
 ''' <summary>
-''' The store manager of 002 on stores the tests make.
+''' The store manager of Daltatia.GOarchive.Entrepot on stores the tests make.
 ''' </summary>
 Public Class EntrepotTests
     Implements IDisposable
