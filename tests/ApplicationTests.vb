@@ -2,7 +2,7 @@ Imports Daltatia.GOarchive.Entrepot
 Imports Daltatia.GOarchive.Application
 
 ''' <summary>
-''' 001's COM-callable classes behind the licence, on a store with the local territories Normandin
+''' Daltatia.GOarchive.Application's COM-callable classes behind the licence, on a store with the local territories Normandin
 ''' (92012) and Girardville (92025), made by Daltatia.Territoires and stored, and package GOcadastre.
 ''' </summary>
 Public Class ApplicationTests

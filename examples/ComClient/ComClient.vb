@@ -1,4 +1,4 @@
-' Plays the part of a program that calls 001 through COM: it creates Basic or Reception by name
+' Plays the part of a program that calls Daltatia.GOarchive.Application through COM: it creates Basic or Reception by name
 ' with CreateObject, as a COM client does, calls the method its arguments name late-bound, and
 ' prints the result. Under Mono there is no COM: CreateObject finds the class by its full name in
 ' the assemblies beside this program.
