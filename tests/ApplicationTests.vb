@@ -92,7 +92,7 @@ Public Class ApplicationTests
             Assert.Equal({cas.Item2}, Ecrans.Messages)
         Next
 
-        ' An edition cancelled by an administrator, as 004's butAnnulerEdit does it.
+        ' An edition cancelled by an administrator, as the main window's butAnnulerEdit does it.
         TestStore.Autoriser(_mgr, role, Role.AccesEnum.Edition)
         Assert.True(_mgr.CopyLocal(normandin, _paq, True))
         _mgr.GetInfoEntrepot(normandin, _paq, _mgr.Poste).CopieEdition.ReleaseLock(_mgr.Connection, True, "Annulée")

@@ -4,7 +4,7 @@ Imports Daltatia.GOarchive.Entrepot
 Imports GOarchiveEntrepot
 
 ''' <summary>
-''' 004's settings, profile and store management dialogs, and the main window's close, behind the
+''' The main program's settings, profile and store management dialogs, and the main window's close, behind the
 ''' licence on a store the test makes.
 ''' </summary>
 Public Class DialoguesTests

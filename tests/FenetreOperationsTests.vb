@@ -4,7 +4,7 @@ Imports GOarchiveEntrepot
 Imports Res = GOarchiveEntrepot.My.Resources.Resources
 
 ''' <summary>
-''' The operations of 004's main window on a territory and package, through its buttons: local
+''' The operations of the main window on a territory and package, through its buttons: local
 ''' copies, publishes and cancelled editions, between a store and local territories made by Daltatia.Territoires.
 ''' Normandin (92012) is local; Girardville (92025) is in the store only.
 ''' </summary>

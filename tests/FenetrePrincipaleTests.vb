@@ -3,7 +3,7 @@ Imports GOarchiveEntrepot
 Imports Res = GOarchiveEntrepot.My.Resources.Resources
 
 ''' <summary>
-''' 004's main window, opened behind the licence on a store the test makes.
+''' The main window, opened behind the licence on a store the test makes.
 ''' </summary>
 Public Class FenetrePrincipaleTests
     Implements IDisposable

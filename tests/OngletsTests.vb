@@ -3,7 +3,7 @@ Imports GOarchiveEntrepot
 Imports Res = GOarchiveEntrepot.My.Resources.Resources
 
 ''' <summary>
-''' 004's main window behind the licence: the copies and archives tabs, and the package menu, on a
+''' The main window behind the licence: the copies and archives tabs, and the package menu, on a
 ''' store with the local territory Normandin made by Daltatia.Territoires.
 ''' </summary>
 Public Class OngletsTests

@@ -112,7 +112,7 @@ Public Class frmGOarchiveProgress
     End Sub
 
     ''' <summary>
-    ''' The end state of a finished transfer; 004 also calls it after cancelling an edition.
+    ''' The end state of a finished transfer; the main program also calls it after cancelling an edition.
     ''' </summary>
     Public Sub TraitementTermine()
         Me.Text = "GOentrepôt - Traitement terminé"

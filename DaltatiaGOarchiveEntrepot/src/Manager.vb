@@ -621,7 +621,7 @@ Public Class Manager
         Dim cp As New Copie(Connection, terr, paq, Poste)
         Dim terrLoc As TerritoireLocal = TerritoireLocalParCode(terr.CodeMuni)
         If cp.IdCopie = -1 AndAlso terrLoc IsNot Nothing AndAlso GetInfoEntrepot(terr, paq, Poste).DerniereArchive Is Nothing Then
-            ' The first publish, which 004 offers with no copy while the store has no archive, sends
+            ' The first publish, which the main program offers with no copy while the store has no archive, sends
             ' the local territory's data; the copy row it leaves is this user's, for reading.
             cp.IdUtilisateur = Utilisateur.IdUtilisateur
             cp.DossierLocal = IO.Path.GetFullPath(terrLoc.TerritoirePath)
