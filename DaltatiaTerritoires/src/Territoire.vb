@@ -23,9 +23,9 @@ Public Class Territoire
     ''' <summary>
     ''' fuseau must be an integer string; Integer.Parse throws otherwise.
     ''' </summary>
-    Public Sub New(ByVal nomTerritoire As String, ByVal aliasTerriroire As String, ByVal code As String, ByVal directory As String, ByVal fuseau As String, Optional ByVal listeCodes As String = "")
+    Public Sub New(ByVal nomTerritoire As String, ByVal aliasTerritoire As String, ByVal code As String, ByVal directory As String, ByVal fuseau As String, Optional ByVal listeCodes As String = "")
         Me.NomTerritoire = nomTerritoire
-        Me.[Alias] = aliasTerriroire
+        Me.[Alias] = aliasTerritoire
         Me.CodeMunicipalite = code
         Me.RootDirectory = directory
         ' Every data path below is built from this folder, e.g. root "D:\Terr" and territory
@@ -39,16 +39,16 @@ Public Class Territoire
             Me.ListeCodes.Add(code)
         Else
             ' Entries are not trimmed and empty ones are kept, so "A, B" stores " B".
-            Dim splitender() As String = listeCodes.Split(",".ToCharArray)
-            If splitender.Length > 0 Then
-                For I = 0 To splitender.Length - 1
-                    Me.ListeCodes.Add(splitender(I))
+            Dim codes() As String = listeCodes.Split(",".ToCharArray)
+            If codes.Length > 0 Then
+                For I = 0 To codes.Length - 1
+                    Me.ListeCodes.Add(codes(I))
                 Next
             End If
         End If
 
         ' Must run last: the scan reads CodeMunicipalite and BaseDirectory set above.
-        Me.InitListApplication(aliasTerriroire)
+        Me.InitListApplication(aliasTerritoire)
     End Sub
 #End Region
 
@@ -239,10 +239,10 @@ Public Class Territoire
 
 #Region "Méthodes privées"
     Private Function HasRole() As Boolean
-        Dim rleDir As New DirectoryInfo(Path.Combine(Me.BaseDirectory, "RoleFoncier"))
+        Dim roleDir As New DirectoryInfo(Path.Combine(Me.BaseDirectory, "RoleFoncier"))
         ' The assessment roll counts as present when RoleFoncier holds any .mdb file, and is
         ' always treated as Access.
-        If rleDir.Exists AndAlso rleDir.GetFiles("*.mdb").Length > 0 Then
+        If roleDir.Exists AndAlso roleDir.GetFiles("*.mdb").Length > 0 Then
             Return True
         End If
         Return False
