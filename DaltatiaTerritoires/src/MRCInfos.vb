@@ -43,16 +43,16 @@ Public Class MRCInfos
         Dim currentMuniInfo As MuniInfo = Nothing
         Do While reader.Read()
 
-            Dim temp As String
+            Dim mrcCode As String
             If reader.IsDBNull(reader.GetOrdinal("MRC_CODE")) Then
-                temp = "999"
+                mrcCode = "999"
             Else
-                temp = reader.GetString(reader.GetOrdinal("MRC_CODE")).Substring(2, 3)
+                mrcCode = reader.GetString(reader.GetOrdinal("MRC_CODE")).Substring(2, 3)
             End If
 
             ' A new county starts only when the key differs from the previous row's key. The same
             ' key reappearing later would create a second entry.
-            If currentMrcInfo Is Nothing OrElse currentMrcInfo.Code <> temp Then
+            If currentMrcInfo Is Nothing OrElse currentMrcInfo.Code <> mrcCode Then
                 currentMrcInfo = New MRCInfo(reader)
                 Me.Add(currentMrcInfo)
             End If
@@ -81,8 +81,8 @@ Public Class MRCInfos
     ''' </summary>
     Public Function FindMuni(code As String) As MuniInfo
         Dim found As MuniInfo = Nothing
-        For Each region In Me
-            found = region.FirstOrDefault(Function(m) m.Code = code)
+        For Each mrc In Me
+            found = mrc.FirstOrDefault(Function(m) m.Code = code)
 
             If found IsNot Nothing Then
                 Exit For
@@ -104,11 +104,11 @@ Public Class MRCInfos
     Public Function FindMRC(muni As MuniInfo) As MRCInfo
         Dim found As MuniInfo = Nothing
         Dim foundMRC As MRCInfo = Nothing
-        For Each region In Me
-            found = region.FirstOrDefault(Function(m) m.Code = muni.Code)
+        For Each mrc In Me
+            found = mrc.FirstOrDefault(Function(m) m.Code = muni.Code)
 
             If found IsNot Nothing Then
-                foundMRC = region
+                foundMRC = mrc
                 Exit For
             End If
 
