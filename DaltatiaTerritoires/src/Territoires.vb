@@ -244,8 +244,8 @@ Public Class Territoires
             ' "Normandin (92012)".
             sMuniSuffixe = Left(sDirName, 5)
         Else
-            For Each sCodeMuni2 As String In sMuni
-                listDirectories = String.Concat(listDirectories, "    - ", sCodeMuni2, vbCr)
+            For Each sCodeMuni As String In sMuni
+                listDirectories = String.Concat(listDirectories, "    - ", sCodeMuni, vbCr)
             Next
 
             ' With several municipalities the caller supplies the folder name and suffix. An empty
