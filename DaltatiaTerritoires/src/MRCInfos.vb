@@ -95,10 +95,7 @@ Public Class MRCInfos
 
     Public Function FindMRC(code As String) As MRCInfo
 
-        Dim found As MRCInfo = Nothing
-        found = Me.FirstOrDefault(Function(m) m.Code = code)
-
-        Return found
+        Return Me.FirstOrDefault(Function(m) m.Code = code)
     End Function
 
     Public Function FindMRC(muni As MuniInfo) As MRCInfo

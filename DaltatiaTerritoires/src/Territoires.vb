@@ -346,8 +346,7 @@ Public Class Territoires
                 ' with the suffix, base path and code list that LoadData would read.
                 Me.LoadData()
             Else
-                Dim NewTerr As Territoire = New Territoire(sDirName, sTerrNameAlias, sMuniSuffixe, sBasePath, sFuseau, sMuniListCodes)
-                _listTerritoires.Add(NewTerr)
+                _listTerritoires.Add(New Territoire(sDirName, sTerrNameAlias, sMuniSuffixe, sBasePath, sFuseau, sMuniListCodes))
             End If
 
             Return True
