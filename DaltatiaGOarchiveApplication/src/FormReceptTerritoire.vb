@@ -32,7 +32,7 @@ Public Class FormReceptTerritoire
         Me.Close()
     End Sub
 
-    Private Sub FormStructTerritoire_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FormReceptTerritoire_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim gridCol As DataGridViewComboBoxColumn
         Dim sDispo As String
         Dim sAction As String
