@@ -143,7 +143,7 @@ Public Class Setup
         If mgr.TerritoiresEntrepot(False).Count() = 0 Then
             Dim dr As DialogResult = MessageBox.Show(My.Resources.QuesCreationTerr, My.Resources.TitleBDEntrepot, MessageBoxButtons.YesNo)
             If dr = Windows.Forms.DialogResult.No Then Return False
-            Dim roleAdmin As Role = CType(mgr.Roles, List(Of Role))(0)
+            Dim roleAdmin As Role = mgr.Roles(0)
 
             Dim lstTerrLoc As List(Of Territoire) = mgr.TerritoiresLocal()
             For Each territoire As Territoire In lstTerrLoc
@@ -164,7 +164,7 @@ Public Class Setup
             If dr = Windows.Forms.DialogResult.No Then Return False
 
             Dim util As New Utilisateur(mgr.NomUtilisateur, mgr.NomUtilisateur, True)
-            util.Role(Nothing, False) = CType(mgr.Roles, List(Of Role))(0)
+            util.Role(Nothing, False) = mgr.Roles(0)
 
             mgr.Store(util)
         End If
