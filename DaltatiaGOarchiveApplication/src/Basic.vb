@@ -173,7 +173,7 @@ Public Class Basic
                 msg = My.Resources.MsgPermissionLectureSeule
             End If
 
-            Dim he As DialogResult = MessageBox.Show(msg, My.Resources.TitlePublierDonnees, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(msg, My.Resources.TitlePublierDonnees, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
 
             Return
 
@@ -188,7 +188,7 @@ Public Class Basic
             If (infoEnt.CopieLocale.EditionAnnulee) Then
 
                 Dim msg As String = My.Resources.MsgPublierEditionAnnulee
-                Dim he As DialogResult = MessageBox.Show(msg, My.Resources.TitlePublierDonnees, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                MessageBox.Show(msg, My.Resources.TitlePublierDonnees, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
 
                 Return
 

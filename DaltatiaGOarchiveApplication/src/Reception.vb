@@ -41,7 +41,6 @@ Public Class Reception
     Public Function VerifierOuvrirTerr(ByRef codesMuni() As String, ByRef nomPaq As String) As Boolean
         Dim mgr As New Entrepot.Manager
         mgr.Inititialize(mgr.Config.EntrepotPath)
-        Dim cp As New Basic
         Dim ttInfo As EntrepotTerrInfo
         Dim paq As Entrepot.Paquet = mgr.PaquetParNom(nomPaq)
         ' An unknown package returns False before any territory is read or the dialog is shown.

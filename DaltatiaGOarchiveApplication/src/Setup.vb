@@ -145,8 +145,7 @@ Public Class Setup
             If dr = Windows.Forms.DialogResult.No Then Return False
             Dim roleAdmin As Role = mgr.Roles(0)
 
-            Dim lstTerrLoc As List(Of Territoire) = mgr.TerritoiresLocal()
-            For Each territoire As Territoire In lstTerrLoc
+            For Each territoire As Territoire In mgr.TerritoiresLocal()
                 Dim terrEntr As New TerritoireEntrepot(territoire)
                 mgr.Store(terrEntr)
 

@@ -199,8 +199,7 @@ Public Class frmGOarchiveProgress
 
         msg = String.Format("Des données sont verrouillées par {0} ({1}): ", user.Utilisateur, user.NomUtilisateur)
         Me.AddMessage(msg, MessageType.Warning)
-        msg = data
-        Me.AddMessage(msg, MessageType.Warning)
+        Me.AddMessage(data, MessageType.Warning)
         ' Clearing _inProgress makes the next Cancel click close the window instead of only
         ' raising the flag. DataIsApplicationLocked leaves it unchanged.
         _inProgress = False
