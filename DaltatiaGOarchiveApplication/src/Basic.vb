@@ -115,18 +115,18 @@ Public Class Basic
 
         If (bMaintenant) Then
 
-            Dim frm2 As New frmGOarchiveProgress
+            Dim frmProgress As New frmGOarchiveProgress
 
-            frm2.ArchiveManager = mgr
-            frm2.Show()
+            frmProgress.ArchiveManager = mgr
+            frmProgress.Show()
 
             ' For a cancelled edition the lock on the old copy is released before CopyLocal
             ' fetches the new one; the two messages frame that release in the progress form.
             If (bAnnul) Then
 
-                frm2.AddMessage(My.Resources.MsgAnnulationEdition, frmGOarchiveProgress.MessageType.BlockBeginEnd)
+                frmProgress.AddMessage(My.Resources.MsgAnnulationEdition, frmGOarchiveProgress.MessageType.BlockBeginEnd)
                 mgr.ReleaseLock(cLocale)
-                frm2.AddMessage(String.Format(My.Resources.FormatEditionAnnulee, paq.NomPaquet, terr.NomTerritoire), frmGOarchiveProgress.MessageType.BlockBeginEnd)
+                frmProgress.AddMessage(String.Format(My.Resources.FormatEditionAnnulee, paq.NomPaquet, terr.NomTerritoire), frmGOarchiveProgress.MessageType.BlockBeginEnd)
 
             End If
 
@@ -284,11 +284,11 @@ Public Class Basic
         ' Cancelling the note stops before the progress form opens, so nothing is published.
         If he2 = Windows.Forms.DialogResult.Cancel Then Return
 
-        Dim frm2 As New frmGOarchiveProgress
+        Dim frmProgress As New frmGOarchiveProgress
 
-        frm2.ArchiveManager = mgr
+        frmProgress.ArchiveManager = mgr
         ' The form is shown modeless; with ownerForm set to Nothing it has no parent window.
-        frm2.Show(ownerForm)
+        frmProgress.Show(ownerForm)
 
         '----- Faire la publication -----
         mgr.Publish(terr, paq, note, bDelCopieLoc, GOnetMAJAVerifier, reallybDelCopieLoc)

@@ -17,17 +17,17 @@ Public Class Reception
 
 
     Private Function FormatNomUtilisateur(ByVal mgr As Manager, idUtil As Int32) As String
-        Dim cp As Utilisateur = mgr.Utilisateur(idUtil)
+        Dim util As Utilisateur = mgr.Utilisateur(idUtil)
         Dim res As String = ""
-        If cp Is Nothing Then
+        If util Is Nothing Then
             ' An unknown user id falls back to the label plus the id; an empty display name falls
             ' back to the login.
             res = My.Resources.LabelId & idUtil
         Else
-            If cp.NomUtilisateur <> "" Then
-                res = cp.NomUtilisateur
+            If util.NomUtilisateur <> "" Then
+                res = util.NomUtilisateur
             Else
-                res = cp.Utilisateur
+                res = util.Utilisateur
             End If
         End If
         Return res
