@@ -30,8 +30,8 @@ Public Class Basic
         If (terr Is Nothing) Then
 
             MessageBox.Show( _
-                Global.Daltatia.GOarchive.Application.My.Resources.Resources.MesAucunTerrCodeMuni + _
-                codeMuni, Global.Daltatia.GOarchive.Application.My.Resources.Resources.TitleErr, MessageBoxButtons.OK, _
+                My.Resources.MesAucunTerrCodeMuni + _
+                codeMuni, My.Resources.TitleErr, MessageBoxButtons.OK, _
                 MessageBoxIcon.Exclamation)
 
         End If
@@ -50,8 +50,8 @@ Public Class Basic
         If (paq Is Nothing) Then
 
             MessageBox.Show( _
-                Global.Daltatia.GOarchive.Application.My.Resources.Resources.MesAucunPaquet + _
-                nomPaq, Global.Daltatia.GOarchive.Application.My.Resources.Resources.TitleErr, MessageBoxButtons.OK, _
+                My.Resources.MesAucunPaquet + _
+                nomPaq, My.Resources.TitleErr, MessageBoxButtons.OK, _
                 MessageBoxIcon.Exclamation)
 
         End If
