@@ -695,7 +695,7 @@ Public Class frmGOarchiveEntrepot
             End With
         End If
 
-        Dim exist As Boolean = False
+        Dim enEdition As Boolean = False
         Dim checkoutToSend As Boolean = False
         Dim copieEdition As Copie = Nothing
         msg = My.Resources.QuesRecupCopieEdition
@@ -721,7 +721,7 @@ Public Class frmGOarchiveEntrepot
                 Dim rep As DialogResult = MessageBox.Show(Me, msg, My.Resources.TitleCopieLocale, MessageBoxButtons.YesNo, MessageBoxIcon.Question)
                 If rep = Windows.Forms.DialogResult.No Then Exit Sub
 
-                exist = False
+                enEdition = False
 
             Case Else
                 If _checkedoutOtherUser Then
@@ -729,19 +729,19 @@ Public Class frmGOarchiveEntrepot
                     Dim rep As DialogResult = MessageBox.Show(Me, msg, My.Resources.TitleCopieLocale, MessageBoxButtons.YesNo, MessageBoxIcon.Question)
                     If rep = Windows.Forms.DialogResult.No Then Exit Sub
 
-                    exist = False
+                    enEdition = False
                 ElseIf info.CopieEdition IsNot Nothing Then
                     msg = My.Resources.QuesRecupEditionExiste
                     Dim rep As DialogResult = MessageBox.Show(Me, msg, My.Resources.TitleCopieLocale, MessageBoxButtons.YesNo, MessageBoxIcon.Question)
                     If rep = Windows.Forms.DialogResult.No Then Exit Sub
 
-                    exist = True
+                    enEdition = True
                 Else
                     msg = My.Resources.QuesRecupCopieEdition
                     Dim result As DialogResult = MessageBox.Show(Me, msg, My.Resources.TitleCopieLocale, MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question)
                     If result = DialogResult.Cancel Then Exit Sub
 
-                    exist = (result = DialogResult.Yes)
+                    enEdition = (result = DialogResult.Yes)
                 End If
         End Select
 
@@ -760,7 +760,7 @@ Public Class frmGOarchiveEntrepot
             p.AddMessage(String.Format(My.Resources.FormatEditionAnnulee, selPaq.NomPaquet, selTerr.NomTerritoire), frmGOarchiveProgress.MessageType.BlockBeginEnd)
         End If
 
-        Manager.CopyLocal(selTerr, selPaq, exist)
+        Manager.CopyLocal(selTerr, selPaq, enEdition)
         ResetDonneeInfo()
     End Sub
 
@@ -929,7 +929,7 @@ Public Class frmGOarchiveEntrepot
                 ' True when the edit checkout was taken from this same workstation. In that case
                 ' the checkout is released and a fresh copy is fetched with False, which is why
                 ' MsgModifPerdues is added to the question.
-                Dim checkoutOnOtherComputer As Boolean = (info.CopieEdition.Poste = Manager.Poste)
+                Dim checkoutOnThisComputer As Boolean = (info.CopieEdition.Poste = Manager.Poste)
                 Dim msgSup As String = String.Format(My.Resources.FormatDonneeEditionPar, info.CopieEdition.DateCopie, FormatNomUtilisateur(info.CopieEdition.IdUtilisateur), info.CopieEdition.Poste) & vbCrLf & vbCrLf
                 Dim adminOper As Boolean
 
@@ -939,7 +939,7 @@ Public Class frmGOarchiveEntrepot
                 If adminOper Then
                     msgSup &= My.Resources.MsgOPerationAdmin & vbCrLf & vbCrLf
                 End If
-                If checkoutOnOtherComputer Then
+                If checkoutOnThisComputer Then
                     msgSup &= My.Resources.MsgModifPerdues & vbCrLf
                 End If
 
@@ -954,7 +954,7 @@ Public Class frmGOarchiveEntrepot
                 p.ArchiveManager = Manager
                 p.Show(Me)
 
-                If checkoutOnOtherComputer Then
+                If checkoutOnThisComputer Then
                     Manager.ReleaseLock(info.CopieEdition)
 
                     If Manager.CopyLocal(selTerr, selPaq, False) Then
@@ -1089,7 +1089,7 @@ Public Class frmGOarchiveEntrepot
 
     ''' <summary>
     ''' Restores a single archive only. If the local copy is in edition, the user must confirm, and
-    ''' the restore then runs with exist True.
+    ''' the restore then runs with enEdition True.
     ''' </summary>
     Private Sub Button1_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butRestaurer.Click
         If dgvArchives.SelectedRows.Count = 0 Then Exit Sub
@@ -1107,7 +1107,7 @@ Public Class frmGOarchiveEntrepot
         Dim territoire As TerritoireEntrepot = Manager.TerritoireEntrepot(archive.IdTerritoire)
         Dim paq As Paquet = Manager.PaquetParNom(archive.NomPaquet)
         Dim info As InfoEntrepot = Manager.GetInfoEntrepot(territoire, paq, Manager.Poste)
-        Dim exist As Boolean = False
+        Dim enEdition As Boolean = False
 
         If info.CopieLocale IsNot Nothing AndAlso info.CopieLocale.Edition Then
             msg = String.Format( _
@@ -1116,13 +1116,13 @@ Public Class frmGOarchiveEntrepot
             result = MessageBox.Show(msg, My.Resources.TitleRecupArchive, MessageBoxButtons.YesNo, MessageBoxIcon.Question)
             If result = Windows.Forms.DialogResult.No Then Exit Sub
 
-            exist = True
+            enEdition = True
         End If
 
         Dim p As New frmGOarchiveProgress
         p.ArchiveManager = Manager
         p.Show(Me)
-        Manager.RestoreArchive(territoire, paq, archive, exist)
+        Manager.RestoreArchive(territoire, paq, archive, enEdition)
 
         ResetDonneeInfo()
 
