@@ -611,7 +611,7 @@ Public Class frmGOarchiveEntrepot
 
 
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butPublish.Click
+    Private Sub butPublish_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butPublish.Click
         Dim setup As Setup
         Dim selTerr As TerritoireEntrepot = Me.cboTerritoire.SelectedItem
         Dim selPaq As Paquet = Me.clbPaquet.SelectedItem
@@ -905,7 +905,7 @@ Public Class frmGOarchiveEntrepot
         ResetDonneeInfo()
     End Sub
 
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butAnnulerEdit.Click
+    Private Sub butAnnulerEdit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butAnnulerEdit.Click
         Dim selTerr As TerritoireEntrepot = Me.cboTerritoire.SelectedItem
         Dim selPaq As Paquet = Me.clbPaquet.SelectedItem
 
@@ -1091,7 +1091,7 @@ Public Class frmGOarchiveEntrepot
     ''' Restores a single archive only. If the local copy is in edition, the user must confirm, and
     ''' the restore then runs with enEdition True.
     ''' </summary>
-    Private Sub Button1_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butRestaurer.Click
+    Private Sub butRestaurer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butRestaurer.Click
         If dgvArchives.SelectedRows.Count = 0 Then Exit Sub
         If dgvArchives.SelectedRows.Count > 1 Then Exit Sub
 
@@ -1267,7 +1267,7 @@ Public Class frmGOarchiveEntrepot
     ''' <summary>
     ''' Resets the three filters without a reload for each, then loads once.
     ''' </summary>
-    Private Sub Button1_Click_2(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butCopieAnnulerFiltre.Click
+    Private Sub butCopieAnnulerFiltre_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butCopieAnnulerFiltre.Click
         _fromHere = True
         Me.cboCopieTerrFiltre.SelectedIndex = 0
         Me.cboCopiePaqFiltre.SelectedIndex = 0
@@ -1401,7 +1401,7 @@ Public Class frmGOarchiveEntrepot
         Me.lblNomUtilisateur.Text = Manager.Utilisateur.NomUtilisateur
     End Sub
 
-    Private Sub Button1_Click_3(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         EditProfile()
     End Sub
 
@@ -1473,7 +1473,7 @@ Public Class frmGOarchiveEntrepot
     ''' Creates the package folders in the local territory; a failure is shown in a message, not
     ''' raised.
     ''' </summary>
-    Private Sub CréerLaStructureToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ctxMenuCreateStructureMenuItem.Click
+    Private Sub ctxMenuCreateStructureMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ctxMenuCreateStructureMenuItem.Click
 
         Dim selTerr As TerritoireEntrepot = Me.cboTerritoire.SelectedItem
         If selTerr Is Nothing Then Exit Sub

@@ -246,7 +246,7 @@ Public Class frmGOarchiveGestion
     ''' This is wired to CellClick, so any click on a cell reloads the files of the selected
     ''' dataset.
     ''' </summary>
-    Private Sub dgvPaquets_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles dgvPaquets.CellClick
+    Private Sub dgvPaquets_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles dgvPaquets.CellClick
         ' Mono raises CellClick before it selects the clicked row, so that row is selected here.
         If e.RowIndex >= 0 Then
             dgvPaquets.ClearSelection()
