@@ -147,13 +147,11 @@ Public Class CustomAutoCompleteComboBox
     End Sub
 
     Private Function CalculateTop() As Integer
-        Dim temp As Integer = Me.Top + Me.Height
-        Return temp
+        Return Me.Top + Me.Height
     End Function
 
     Private Function CalculateLeft() As Integer
-        Dim temp As Integer = Me.Left
-        Return temp
+        Return Me.Left
     End Function
 
     Private Sub HideSuggestListbox()

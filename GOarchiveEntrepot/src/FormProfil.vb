@@ -6,7 +6,7 @@ Public Class FormProfil
 
         'Sortir si pas de nom
         If txtNom.Text = "" Then
-            Dim res As DialogResult = MessageBox.Show("Spécifier un identifiant et un nom pour l'utilisateur.", "GOentrepôt - Profil de l'utilisateur", MessageBoxButtons.OK)
+            MessageBox.Show("Spécifier un identifiant et un nom pour l'utilisateur.", "GOentrepôt - Profil de l'utilisateur", MessageBoxButtons.OK)
             ' OK_Button has no DialogResult of its own, so leaving here keeps the dialog open for
             ' correction.
             Exit Sub
@@ -25,7 +25,7 @@ Public Class FormProfil
             If Utilisateurs.NomUtilisateurExists(My.Manager.Connection, My.Manager.Utilisateur) Then
                 ' The taken name is not kept, or a second OK would store it unchecked.
                 My.Manager.Utilisateur.NomUtilisateur = ancienNom
-                Dim res As DialogResult = MessageBox.Show("Un utilisateur avec ce nom existe déjà. Changer le nom.", "GOentrepôt - Profil de l'utilisateur", MessageBoxButtons.OK)
+                MessageBox.Show("Un utilisateur avec ce nom existe déjà. Changer le nom.", "GOentrepôt - Profil de l'utilisateur", MessageBoxButtons.OK)
                 Exit Sub
             Else
                 ModifFlag = True

@@ -1070,20 +1070,16 @@ Public Class frmGOarchiveEntrepot
     ''' reaches explorer whole, backslashes and spaces included.
     ''' </summary>
     Private Sub AfficherArchive(ByVal archivePath As String)
-        Dim cmd As Boolean
         Dim newprocess As Process
-        Dim newargs As String
 
         If Not System.IO.File.Exists(archivePath) Then
             MessageBox.Show(String.Format(My.Resources.FormatFichierArchiveNonExistant, archivePath), My.Resources.TitleAvertissement, MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Exit Sub
         End If
         newprocess = New Process
-        cmd = False
 
         newprocess.StartInfo.FileName = "explorer"
-        newargs = "/e,/open,""" & archivePath & """"
-        newprocess.StartInfo.Arguments = newargs
+        newprocess.StartInfo.Arguments = "/e,/open,""" & archivePath & """"
         newprocess.Start()
     End Sub
 
@@ -1434,9 +1430,7 @@ Public Class frmGOarchiveEntrepot
     End Sub
 
     Private Sub ShowFolder(ByVal folder As String)
-        Dim cmd As Boolean
         Dim newprocess As Process
-        Dim newargs As String
 
         If Not System.IO.Directory.Exists(folder) Then
             MessageBox.Show(String.Format(My.Resources.MsgEmplacementExistePas, folder), "Emplacement non existant", MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -1444,13 +1438,9 @@ Public Class frmGOarchiveEntrepot
         End If
 
         newprocess = New System.Diagnostics.Process
-        cmd = False
 
         newprocess.StartInfo.FileName = "explorer"
-        newargs = "/e,/open,""" & folder & """"
-
-
-        newprocess.StartInfo.Arguments = newargs
+        newprocess.StartInfo.Arguments = "/e,/open,""" & folder & """"
         newprocess.Start()
     End Sub
 

@@ -389,7 +389,6 @@ Public Class frmGOarchiveGestion
         Dim rp As RolePaquet = dgvRolePaquets.Rows(e.RowIndex).DataBoundItem
 
         If e.ColumnIndex = 0 Then
-            Dim idPaquet As Integer = e.Value
             Dim paq As Paquet = My.ModGOarchiveEntrepotApp.Manager.Paquets.FirstOrDefault(Function(p) p.IdPaquet = rp.IdPaquet)
             e.Value = paq.Description
         ElseIf e.ColumnIndex = 1 Then
@@ -401,7 +400,6 @@ Public Class frmGOarchiveGestion
         Dim rt As RoleTerritoire = dgvRoleTerritoires.Rows(e.RowIndex).DataBoundItem
 
         If e.ColumnIndex = 0 Then
-            Dim idTerritoire As Integer = e.Value
             Dim terrEnt As TerritoireEntrepot = My.ModGOarchiveEntrepotApp.Manager.TerritoireEntrepot(rt.IdTerritoire)
             e.Value = terrEnt.AliasTerritoire
         ElseIf e.ColumnIndex = 1 Then
