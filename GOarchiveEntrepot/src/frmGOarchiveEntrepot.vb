@@ -589,7 +589,7 @@ Public Class frmGOarchiveEntrepot
     ''' close, so after the first close the saved location and size are always used.
     ''' </summary>
     Private Sub frmGOarchiveEntrepot_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
-        Me.Text &= " " & Application.ProductVersion.ToString
+        Me.Text &= " " & Application.ProductVersion
         InitForm()
         If Not My.Settings.DefaultLocation Then
             ' Manual, or Mono centres the window after Load and the saved location is lost.
