@@ -137,12 +137,12 @@ Public Class frmGOarchiveParametres
     cboEntrepotDef.SelectedItem = currDef
   End Sub
 
-  Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butReactLicence.Click
+  Private Sub butReactLicence_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butReactLicence.Click
     Dim installP As New GOarchive.Application.Setup
     installP.ReactiverLicence()
   End Sub
 
-  Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butListeTerr.Click
+  Private Sub butListeTerr_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butListeTerr.Click
     Dim installP As New GOarchive.Application.Setup
     installP.ListerTerritoires()
   End Sub
