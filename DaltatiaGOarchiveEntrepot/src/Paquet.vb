@@ -434,12 +434,12 @@ Public Class Paquets
         Return MyBase.Item(index)
     End Function
 
-    Public Shadows Sub Add(ByVal user As Paquet)
-        MyBase.Add(user)
+    Public Shadows Sub Add(ByVal paq As Paquet)
+        MyBase.Add(paq)
     End Sub
 
-    Public Shadows Sub Remove(ByVal user As Paquet)
-        MyBase.Remove(user)
+    Public Shadows Sub Remove(ByVal paq As Paquet)
+        MyBase.Remove(paq)
     End Sub
 End Class
 
