@@ -360,7 +360,7 @@ Public Class Manager
                 If util IsNot Nothing Then
                     If where <> "" Then where &= " AND "
                     where &= "IdUtilisateur = ?"
-                    Dim putil As DbParameter = ModDb.CreateParameter("@NomPaquet", OleDb.OleDbType.Integer, util.IdUtilisateur)
+                    Dim putil As DbParameter = ModDb.CreateParameter("@IdUtilisateur", OleDb.OleDbType.Integer, util.IdUtilisateur)
                     comm.Parameters.Add(putil)
                 End If
                 If where <> "" Then where = " WHERE " & where
@@ -426,7 +426,7 @@ Public Class Manager
                 If util IsNot Nothing Then
                     If where <> "" Then where &= " AND "
                     where &= "IdUtilisateur = ?"
-                    Dim putil As DbParameter = ModDb.CreateParameter("@NomPaquet", OleDb.OleDbType.Integer, util.IdUtilisateur)
+                    Dim putil As DbParameter = ModDb.CreateParameter("@IdUtilisateur", OleDb.OleDbType.Integer, util.IdUtilisateur)
                     comm.Parameters.Add(putil)
                 End If
                 ' GOnetMAJ is filtered only when a value is given.
