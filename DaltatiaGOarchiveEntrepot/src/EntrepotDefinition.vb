@@ -1,5 +1,5 @@
 ''' <summary>
-''' Classe pour le Binding. Repr?sente un entr?pot
+''' Classe pour le Binding. Représente un entrepôt
 ''' </summary>
 ''' <remarks></remarks>
 Public Class EntrepotDefinition
