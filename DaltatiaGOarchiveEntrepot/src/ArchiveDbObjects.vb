@@ -79,8 +79,7 @@ Partial Public Class UpdateSchema
 
         cmd.Parameters.Add(parm)
 
-        Dim dtmNow As Date = Now()
-        parm = CreateParameter("@DateMAJ", OleDbType.Date, dtmNow)
+        parm = CreateParameter("@DateMAJ", OleDbType.Date, Now())
         cmd.Parameters.Add(parm)
 
         cmd.ExecuteNonQuery()

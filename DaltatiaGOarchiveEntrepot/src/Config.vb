@@ -49,8 +49,7 @@ Public Class Config
         End Set
     End Property
     Private Function GetNameFromPath(path As String) As String
-        Dim dirInfo = New System.IO.DirectoryInfo(path)
-        Return dirInfo.Name
+        Return New System.IO.DirectoryInfo(path).Name
     End Function
 
     Private _definedEntrepots As New List(Of EntrepotDefinition)

@@ -39,9 +39,8 @@ Imports Daltatia.TerrUtil
             ' not cached, so every access queries again.
             If _derniereArchive Is Nothing Then
                 'query de db
-                Dim sql As String = "SELECT * FROM AzArchive WHERE IdTerritoire = ? AND NomPaquet = ? ORDER BY DateArchive DESC"
                 Dim cmd As DbCommand = _conn.CreateCommand()
-                cmd.CommandText = sql
+                cmd.CommandText = "SELECT * FROM AzArchive WHERE IdTerritoire = ? AND NomPaquet = ? ORDER BY DateArchive DESC"
                 ' The ? markers are positional, so the parameters must be added in the same
                 ' order as they appear in the SQL.
                 Dim prm As DbParameter = CreateParameter("@IdTerritoire", OleDb.OleDbType.Integer, Me.Territoire.IdTerritoire)
@@ -104,9 +103,8 @@ Imports Daltatia.TerrUtil
             ' or workstation made it.
             If _copieEdition Is Nothing Then
                 'query de db
-                Dim sql As String = "SELECT * FROM AzCopie WHERE IdTerritoire = ? AND NomPaquet = ? AND Edition = True ORDER BY DateCopie DESC"
                 Dim cmd As DbCommand = _conn.CreateCommand()
-                cmd.CommandText = sql
+                cmd.CommandText = "SELECT * FROM AzCopie WHERE IdTerritoire = ? AND NomPaquet = ? AND Edition = True ORDER BY DateCopie DESC"
                 Dim prm As DbParameter = CreateParameter("@IdTerritoire", OleDb.OleDbType.Integer, Me.Territoire.IdTerritoire)
                 cmd.Parameters.Add(prm)
                 prm = CreateParameter("@NomPaquet", OleDb.OleDbType.VarWChar, Me.Paquet.NomPaquet)
@@ -129,9 +127,8 @@ Imports Daltatia.TerrUtil
             ' with no Edition filter.
             If _copieLocale Is Nothing Then
                 'query de db
-                Dim sql As String = "SELECT * FROM AzCopie WHERE IdTerritoire = ? AND NomPaquet = ? AND Poste = ? ORDER BY DateCopie DESC"
                 Dim cmd As DbCommand = _conn.CreateCommand()
-                cmd.CommandText = sql
+                cmd.CommandText = "SELECT * FROM AzCopie WHERE IdTerritoire = ? AND NomPaquet = ? AND Poste = ? ORDER BY DateCopie DESC"
                 Dim prm As DbParameter = CreateParameter("@IdTerritoire", OleDb.OleDbType.Integer, Me.Territoire.IdTerritoire)
                 cmd.Parameters.Add(prm)
                 prm = CreateParameter("@NomPaquet", OleDb.OleDbType.VarWChar, Me.Paquet.NomPaquet)

@@ -153,9 +153,8 @@ Public Class Manager
             ' Opened once and kept open for the object's life. The path is read only here, so
             ' _entrepotPath must be set first, and later path changes do not reopen it.
             If _conn Is Nothing Then
-                Dim conn As New System.Data.OleDb.OleDbConnection(String.Format( _
+                _conn = New System.Data.OleDb.OleDbConnection(String.Format( _
                 "Provider=Microsoft.ACE.OLEDB.12.0;Data Source={0};Persist Security Info=False;", DatabasePath))
-                _conn = conn
                 _conn.Open()
             End If
             Return _conn
@@ -216,8 +215,7 @@ Public Class Manager
         Dim terrs As Territoires = TerritoiresEntrepot()
         ' Reads every territory and matches CodeMuni case-sensitively. Returns Nothing when none
         ' matches.
-        Dim terr = terrs.FirstOrDefault(Function(t) t.CodeMuni = codeMuni)
-        Return terr
+        Return terrs.FirstOrDefault(Function(t) t.CodeMuni = codeMuni)
     End Function
 
     Public ReadOnly Property Utilisateurs() As Utilisateurs
@@ -314,8 +312,7 @@ Public Class Manager
     ''' </summary>
     Public Function PaquetParNom(nomPaq As String) As Paquet
         Dim paqs As Paquets = Paquets()
-        Dim paq = paqs.FirstOrDefault(Function(t) t.NomPaquet.ToUpper = nomPaq.ToUpper)
-        Return paq
+        Return paqs.FirstOrDefault(Function(t) t.NomPaquet.ToUpper = nomPaq.ToUpper)
     End Function
 
     Public ReadOnly Property TypeOperations() As TypeOperations
@@ -465,8 +462,7 @@ Public Class Manager
 
     Public Function TerritoireLocalParCode(codeMuni As String) As TerritoireLocal
         Dim terrs As Territoires = TerritoiresLocal()
-        Dim terr = terrs.FirstOrDefault(Function(t) t.CodeMuni = codeMuni)
-        Return terr
+        Return terrs.FirstOrDefault(Function(t) t.CodeMuni = codeMuni)
     End Function
 
 
@@ -997,7 +993,6 @@ Public Class Manager
 
     Public Function ExtractArchiveToTemp(archList As List(Of ArchiveDonnee), tempDir As String, ByRef errMsg As String) As Boolean
         Dim cancel As Boolean = False
-        Dim ok As Boolean
         Dim noOK As Boolean = False
         ' An empty list raises CopyError and returns False without setting errMsg.
         If archList.Count = 0 Then
